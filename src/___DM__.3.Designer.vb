@@ -1,0 +1,55 @@
+Partial Class 顧客_DM印刷
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Option普通葉書 As System.Windows.Forms.RadioButton
+    Public WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents COMラベル用紙設定 As System.Windows.Forms.Button
+    Public WithEvents Picture文面内側 As System.Windows.Forms.PictureBox
+    Public WithEvents COM対象者反転 As System.Windows.Forms.Button
+    Public WithEvents Optリスト_DM用 As System.Windows.Forms.RadioButton
+    Public WithEvents Optリスト_宛名用 As System.Windows.Forms.RadioButton
+    Public WithEvents Com表示頁印刷 As System.Windows.Forms.Button
+    Public WithEvents Comb書体 As System.Windows.Forms.ComboBox
+    Public WithEvents Com全印刷 As System.Windows.Forms.Button
+    Public WithEvents Com文面入替 As System.Windows.Forms.Button
+    Public WithEvents Combo用紙サイズ As System.Windows.Forms.ComboBox
+    Public WithEvents OPT氏名のみ As System.Windows.Forms.RadioButton
+    Public WithEvents Opt文面印刷 As System.Windows.Forms.RadioButton
+    Public WithEvents Comダウン As System.Windows.Forms.Button
+    Public WithEvents Comアップ As System.Windows.Forms.Button
+    Public WithEvents Optラベル As System.Windows.Forms.RadioButton
+    Public WithEvents Opt葉書 As System.Windows.Forms.RadioButton
+    Public WithEvents FrmラベルOPT As System.Windows.Forms.GroupBox
+    Public WithEvents PANEL文面外側 As System.Windows.Forms.Panel
+    Public WithEvents Check自社名印刷 As System.Windows.Forms.CheckBox
+    Public WithEvents Frm葉書宛名OPT As System.Windows.Forms.GroupBox
+    Public WithEvents Lbl総頁数 As System.Windows.Forms.Label
+    Public WithEvents Label頁 As System.Windows.Forms.Label
+    Public WithEvents TXT文面名 As System.Windows.Forms.TextBox
+    Public WithEvents Lblスラッシュ As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Com閉じる As System.Windows.Forms.Button
+    Public WithEvents Frame2 As System.Windows.Forms.GroupBox
+    Public WithEvents Picture1 As System.Windows.Forms.PictureBox
+    Public WithEvents Frm自社名フォント As System.Windows.Forms.Panel
+    Public WithEvents Comb自店名書体 As System.Windows.Forms.ComboBox
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Lbl自社名フォント As System.Windows.Forms.Label
+    Public WithEvents Frm文面印刷OPT As System.Windows.Forms.GroupBox
+    Public WithEvents PANEL2 As System.Windows.Forms.Panel
+    Public WithEvents Txt現在頁 As System.Windows.Forms.TextBox
+    Public WithEvents Txtカウンター As System.Windows.Forms.TextBox
+    Public WithEvents Frameカウント表示 As System.Windows.Forms.GroupBox
+    Public WithEvents Com読込中止 As System.Windows.Forms.Button
+    Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Public WithEvents Lblカウント表示 As System.Windows.Forms.Label
+    Public WithEvents LblカウントMAX As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Opt顧客台帳 As System.Windows.Forms.RadioButton
+    Public WithEvents Frame操作内枠 As System.Windows.Forms.GroupBox
+    Public WithEvents Frm操作枠 As System.Windows.Forms.Panel
+    Public WithEvents Lbl対象者総数 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Option年賀葉書 As System.Windows.Forms.RadioButton
+End Class

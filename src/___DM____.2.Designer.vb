@@ -1,0 +1,77 @@
+Partial Class 顧客_DM文面編集
+	Inherits System.Windows.Forms.Form
+#Region "Windows フォーム デザイナーで生成されたコード "
+
+	Public WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents _Check個別文章表示有無 As System.Windows.Forms.CheckBox
+	Public WithEvents _Check共通文表示有無 As System.Windows.Forms.CheckBox
+	Public WithEvents _Checkロゴ表示有無 As System.Windows.Forms.CheckBox
+	Public WithEvents Combo縮小率 As System.Windows.Forms.ComboBox
+	Public WithEvents _Picture個別文 As System.Windows.Forms.PictureBox
+	Public WithEvents Com画像取込み As System.Windows.Forms.Button
+	Public WithEvents Option画像タブ As System.Windows.Forms.RadioButton
+	Public WithEvents Option共通文編集タブ As System.Windows.Forms.RadioButton
+	Public WithEvents Option挨拶文編集タブ As System.Windows.Forms.RadioButton
+	Public WithEvents Option個別文編集タブ As System.Windows.Forms.RadioButton
+	Public WithEvents Combo抽出区分 As System.Windows.Forms.ComboBox
+	Public WithEvents Frame個別文枠 As System.Windows.Forms.GroupBox
+	Public WithEvents _Check縦書き_個別 As System.Windows.Forms.CheckBox
+	Public WithEvents _Txt_個別X As System.Windows.Forms.TextBox
+	Public WithEvents _Txt_個別Y As System.Windows.Forms.TextBox
+	Public WithEvents _Combo個別文字サイズ As System.Windows.Forms.ComboBox
+	Public WithEvents _Combo個別文フォント As System.Windows.Forms.ComboBox
+	Public WithEvents _Pict個別文カラー As System.Windows.Forms.PictureBox
+	Public WithEvents _Txt個別文章 As System.Windows.Forms.TextBox
+	Public WithEvents Label28 As System.Windows.Forms.Label
+	Public WithEvents Label27 As System.Windows.Forms.Label
+	Public WithEvents _Lblセット文番号 As System.Windows.Forms.Label
+	Public WithEvents Label7 As System.Windows.Forms.Label
+	Public WithEvents Label6 As System.Windows.Forms.Label
+	Public WithEvents Label5 As System.Windows.Forms.Label
+	Public WithEvents Label4 As System.Windows.Forms.Label
+	Public WithEvents Label3 As System.Windows.Forms.Label
+	Public WithEvents Label2 As System.Windows.Forms.Label
+	Public WithEvents Label1 As System.Windows.Forms.Label
+	Public WithEvents Frame挨拶文_外枠 As System.Windows.Forms.GroupBox
+	Public WithEvents _Frame挨拶文編集_内枠 As System.Windows.Forms.Panel
+	Public WithEvents _Check挨拶文表示有無 As System.Windows.Forms.CheckBox
+	Public WithEvents _Txt挨拶_X As System.Windows.Forms.TextBox
+	Public WithEvents _Txt挨拶_Y As System.Windows.Forms.TextBox
+	Public WithEvents _Combo挨拶文字サイズ As System.Windows.Forms.ComboBox
+	Public WithEvents _Combo挨拶文フォント As System.Windows.Forms.ComboBox
+	Public WithEvents _Picture挨拶文色 As System.Windows.Forms.PictureBox
+	Public WithEvents _Txt挨拶文 As System.Windows.Forms.TextBox
+	Public WithEvents _Option挨拶文 As System.Windows.Forms.RadioButton
+	Public WithEvents Label63 As System.Windows.Forms.Label
+	Public WithEvents Label8 As System.Windows.Forms.Label
+	Public WithEvents Label9 As System.Windows.Forms.Label
+	Public WithEvents Label17 As System.Windows.Forms.Label
+	Public WithEvents Label19 As System.Windows.Forms.Label
+	Public WithEvents Label23 As System.Windows.Forms.Label
+	Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents TXT_FNAME As System.Windows.Forms.TextBox
+	Public WithEvents Label16 As System.Windows.Forms.Label
+	Public WithEvents Label15 As System.Windows.Forms.Label
+	Public WithEvents _Option画像SUB As System.Windows.Forms.RadioButton
+	Public WithEvents Frame共通文枠 As System.Windows.Forms.GroupBox
+	Public WithEvents Picture共通内枠 As System.Windows.Forms.Panel
+	Public WithEvents Frame共通スクロール用枠 As System.Windows.Forms.Panel
+	Public WithEvents _Check縦書き共通 As System.Windows.Forms.CheckBox
+	Public WithEvents _Txt_共通X As System.Windows.Forms.TextBox
+	Public WithEvents _Txt_共通Y As System.Windows.Forms.TextBox
+	Public WithEvents _Combo共通文字サイズ As System.Windows.Forms.ComboBox
+	Public WithEvents _Combo共通文フォント As System.Windows.Forms.ComboBox
+	Public WithEvents _Pict共通文カラー As System.Windows.Forms.PictureBox
+	Public WithEvents _Txt共通文 As System.Windows.Forms.TextBox
+	Public WithEvents VScroll共通 As System.Windows.Forms.VScrollBar
+	Public WithEvents Label29 As System.Windows.Forms.Label
+	Public WithEvents Label22 As System.Windows.Forms.Label
+	Public WithEvents Label21 As System.Windows.Forms.Label
+	Public WithEvents Label20 As System.Windows.Forms.Label
+	Public WithEvents Label14 As System.Windows.Forms.Label
+	Public WithEvents _Check縦横比維持 As System.Windows.Forms.CheckBox
+	Public WithEvents _Picture_SMN As System.Windows.Forms.PictureBox
+	Public WithEvents _Txtロゴ_X As System.Windows.Forms.TextBox
+	Public WithEvents _Txtロゴ_Y As System.Windows.Forms.TextBox
+#End Region
+End Class
