@@ -1,4 +1,4 @@
-Public Class GLV
+Partial Public Class GLV
 	Public Structure PASW
 		<VBFixedString(32)> Public PS As String '管理担当PASS
 		Public PH As Short          '管理担当PASS

@@ -52,14 +52,14 @@ Public Class EXCELへエクスポート
 
         ST.Name = "在庫商品"
         ST.SaveAs(保存先 & "在庫商品.xls")
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
+        If System.Runtime.InteropServices.Marshal.IsComObject(ST) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
         ST = Nothing
         WK.Close()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
+        If System.Runtime.InteropServices.Marshal.IsComObject(WK) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
         WK = Nothing
         EXC.DisplayAlerts = False
         EXC.Quit()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
+        If System.Runtime.InteropServices.Marshal.IsComObject(EXC) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
         EXC = Nothing
         GC.Collect()
         MsgBox("エクスポート終了" & vbCr & vbCr & "保存先  " & 保存先, 48)
@@ -207,7 +207,7 @@ Public Class EXCELへエクスポート
 
                         SN = .DataGridView1.Columns(j).Name
                         Select Case SN
-                            Case "ID", "氏名", "品名", "仕訳番号", "摘要文", "伝票番号", "和暦", "日付"
+                            Case "ID", "氏名", "品名", "仕訳番号", "摘要文", "伝票番号", "和暦", "日付", "商品ID", "月度"
                                 ST.Cells(i + 3, j + 1) = .DataGridView1.Item(j, i).Value
                             Case Else
                                 SD = IIf(IsDBNull(.DataGridView1.Item(j, i).Value), 0, .DataGridView1.Item(j, i).Value)
@@ -223,14 +223,14 @@ Public Class EXCELへエクスポート
         ST.Name = 保存ファイル名
 
         ST.SaveAs(保存先 & 保存ファイル名 & ".xls")
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
+        If System.Runtime.InteropServices.Marshal.IsComObject(ST) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
         ST = Nothing
         WK.Close()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
+        If System.Runtime.InteropServices.Marshal.IsComObject(WK) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
         WK = Nothing
         EXC.DisplayAlerts = False
         EXC.Quit()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
+        If System.Runtime.InteropServices.Marshal.IsComObject(EXC) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
         EXC = Nothing
         GC.Collect()
         MsgBox("エクスポート終了" & vbCr & vbCr & "保存先  " & 保存先, 48)
@@ -327,7 +327,7 @@ Public Class EXCELへエクスポート
 
             If 顧客ID <> 前の顧客ID Then
 
-                WE = FUN行数確認(顧客ID, "")
+                WE = FUN行数確認(顧客ID, "購入記録")
                 前の顧客ID = 顧客ID
 
             End If
@@ -379,14 +379,14 @@ Public Class EXCELへエクスポート
         ST.Name = テーブル名
 
         ST.SaveAs(保存先 & テーブル名 & ".xls")
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
+        If System.Runtime.InteropServices.Marshal.IsComObject(ST) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
         ST = Nothing
         WK.Close()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
+        If System.Runtime.InteropServices.Marshal.IsComObject(WK) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
         WK = Nothing
         EXC.DisplayAlerts = False
         EXC.Quit()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
+        If System.Runtime.InteropServices.Marshal.IsComObject(EXC) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
         EXC = Nothing
         GC.Collect()
 
@@ -473,7 +473,7 @@ Public Class EXCELへエクスポート
 
             If 顧客ID <> 前の顧客ID Then
 
-                WE = FUN行数確認(顧客ID, "")
+                WE = FUN行数確認(顧客ID, "保有商品")
                 前の顧客ID = 顧客ID
 
             End If
@@ -520,14 +520,14 @@ Public Class EXCELへエクスポート
         ST.Name = テーブル名
 
         ST.SaveAs(保存先 & テーブル名 & ".xls")
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
+        If System.Runtime.InteropServices.Marshal.IsComObject(ST) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(ST)
         ST = Nothing
         WK.Close()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
+        If System.Runtime.InteropServices.Marshal.IsComObject(WK) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(WK)
         WK = Nothing
         EXC.DisplayAlerts = False
         EXC.Quit()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
+        If System.Runtime.InteropServices.Marshal.IsComObject(EXC) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(EXC)
         EXC = Nothing
         GC.Collect()
 

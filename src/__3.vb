@@ -1,4 +1,4 @@
-Public Class 関数部0
+Partial Public Class 関数部0
     Private Shared ab As String
     Private Shared HelpProvider2 As HelpProvider
     ''' <summary>

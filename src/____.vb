@@ -392,8 +392,8 @@ Public Class 関数会計
         FUM前回までの掛残高 = 掛残総額
     End Function
     ''' <summary>
-    ''' Returns the highest stored journal number plus one as an unpadded string. "00000123" gives
-    ''' "124", and an empty table gives "1".
+    ''' Returns the highest stored journal number plus one, padded to eight digits like the stored
+    ''' numbers, so that MAX over the text keeps finding it. "00000123" gives "00000124".
     ''' </summary>
     Public Shared Function FUN最大新仕訳番号設定() As String
         Dim テストデータ As OleDbDataAdapter
@@ -413,7 +413,7 @@ Public Class 関数会計
             新No = Val(TBL0.Rows(0)("最大仕訳No"))
         End If
         新No = 新No + 1
-        FUN最大新仕訳番号設定 = 新No
+        FUN最大新仕訳番号設定 = Right("00000000" & 新No, 8)
     End Function
     ''' <summary>
     ''' Returns the lowest stored journal number minus one, padded with leading zeros.
@@ -435,10 +435,9 @@ Public Class 関数会計
             新No = Val(TBL0.Rows(0)("最小仕訳No"))
         End If
         新No = 新No - 1
-        ' Str puts a leading space on non-negative numbers, which Trim removes. Only two zeros are
-        ' prefixed and Right keeps at most eight characters, so 100 gives "0099". An empty table
-        ' gives -1 and so "00-1".
-        FUN最小新仕訳番号設定 = Right("00" & Trim(Str(新No)), 8)
+        ' Str puts a leading space on non-negative numbers, which Trim removes. The number is padded
+        ' to eight characters, so 100 gives "00000099".
+        FUN最小新仕訳番号設定 = Right("00000000" & Trim(Str(新No)), 8)
     End Function
     ''' <summary>
     ''' Loads the fixed account codes into GLV by name. It has to run before 設定禁止の科目調べ or

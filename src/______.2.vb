@@ -123,7 +123,7 @@ Friend Class 仕訳簡単入力
 
 
     End Sub
-    Private Sub Com登録番号整理_Click(sender As Object, e As EventArgs)
+    Private Sub Com登録番号整理_Click(sender As Object, e As EventArgs) Handles Com登録番号整理.Click
 
         Dim CMD As Short
 
@@ -489,7 +489,7 @@ Friend Class 仕訳簡単入力
             SELSY += "WHERE  (貸方科目 >= '2000' AND 貸方科目 < '3000') "
         End If
 
-        関数部0.一時テーブル作成("", SELSY)
+        関数部0.一時テーブル作成("TEMP_簡単入力用抽出番号", SELSY)
 
 
     End Sub

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Friend Class 予定お知らせ
+Partial Friend Class 予定お知らせ
 	Inherits System.Windows.Forms.Form
 	Private TI As Single
 	
