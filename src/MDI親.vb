@@ -52,6 +52,7 @@ Public Class MDI親
 
     Public Sub mnu予定表編集_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim F As New 予定カレンダー日々
+        F.過去の予定データ削除()
         F.ShowDialog()
         F.Dispose()
     End Sub

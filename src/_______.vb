@@ -21,10 +21,8 @@ Friend Class カレンダー表示
 
         データー読込み()
 
-        ' DateString is MM-dd-yyyy, so characters 7 to 10 are the year and 1 to 2 the month. Val
-        ' turns "03" into 3.
-        Txt年度入力.Text = Mid(DateString, 7, 4)
-        Txt月入力.Text = Val(Mid(DateString, 1, 2))
+        Txt年度入力.Text = Today.Year
+        Txt月入力.Text = Today.Month
 
         コントロール配列作成()
         日付表示()

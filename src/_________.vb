@@ -121,7 +121,10 @@ Friend Class 予定カレンダー日々
         End Select
 
 
-        Txt年度入力.Text = Val(Microsoft.VisualBasic.Left(DateString, 4))
+        Dim WK年 As Short = Val(Microsoft.VisualBasic.Left(DateString, 4))
+        If WK月 > 12 Then WK月 = 1 : WK年 = WK年 + 1
+        If WK月 < 1 Then WK月 = 12 : WK年 = WK年 - 1
+        Txt年度入力.Text = WK年
         Txt月入力.Text = WK月
 
         一覧表示実行(WK日)
@@ -505,7 +508,7 @@ Friend Class 予定カレンダー日々
         締日 = Fun締日読込み(最大の月度)
         締切法 = Fun締切法読込み(最大の月度)
 
-        If 締切法 = 0 Or 締切法 = 2 Then
+        If 締切法 = 0 Or 締切法 = 2 Or 締日 >= 28 Then
 
             WK_年 = YY
             WK_月 = MM + 1
@@ -523,6 +526,8 @@ Friend Class 予定カレンダー日々
 
             WK_日数 = CShort(WK_date.ToString("dd"))
         Else
+            WK_年 = YY
+            WK_月 = MM
             T1 = DateSerial(WK_年, WK_月, 1)
             T2 = T1.AddDays(-1)
             WK_date = T2.ToString
@@ -565,7 +570,7 @@ Friend Class 予定カレンダー日々
             WK日 = WK日 + 1
         Next
 
-        If 締切法 = 1 Or 締切法 = 2 Then
+        If (締切法 = 1 Or 締切法 = 2) And 開始日 > 1 Then
 
             K = 1
             For I = 1 To 締日
