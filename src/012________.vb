@@ -163,9 +163,9 @@ ErrorHandler:
             ' when both are True; this acts as And. This branch is taken only when slots 0, 2 and
             ' 4 are all zero.
             If (f貸合計 = 0) * (f借合計 = 0) Then  ' (商品売上でなくて、非課税だと成分全部Notゼロ)  (売上金額がゼロでもゼロ以外でも)
-                ' With two or more accounts, each of slots 0, 2 and 4 gets one third of the cost,
-                ' including a slot whose account is blank. With cost 900, each gets 300.
-                If Folio数 > 1 Then ZG(i) = 原価合計 / 6 * 2
+                ' With two or more accounts, the cost is shared equally among the slots that have
+                ' an account. With cost 900 and two accounts, each gets 450.
+                If (Folio数 > 1) * (FB(i) <> "") Then ZG(i) = 原価合計 / Folio数
                 If (Folio数 = 1) * (FB(i) <> "") Then ZG(i) = 原価合計
             ElseIf (f貸合計 = f借合計 * -1) * (f貸合計 <> 0) Then   '(売上計上金額が 損益ゼロでゼロ以外) (商品の売上)
                 ' Balanced sale: positive amounts get a negative share of the cost and negative
@@ -189,7 +189,9 @@ ErrorHandler:
 
         ' Fix truncates every share toward zero. The leftover is added to the first nonzero slot
         ' so that slots 0, 2 and 4 add up to the cost. With cost 100 and amounts 1, 1, 1, the
-        ' shares 33, 33, 33 become 34, 33, 33. If all slots are zero, nothing is adjusted.
+        ' shares 33, 33, 33 become 34, 33, 33. If all slots are zero, nothing is adjusted. A
+        ' balanced sale adds up to zero by design and is left as it is.
+        If (f貸合計 = f借合計 * -1) * (f貸合計 <> 0) Then Exit Sub
         For i = 0 To 5 Step 2   '最後に合計が原価と合わない時の処理
             If ZG(i) <> 0 Then
                 ZG(i) = ZG(i) + 原価合計 - f章成分

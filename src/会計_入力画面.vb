@@ -18,6 +18,7 @@ Public Class 会計_入力画面
     Public Txt摘要文 As New TextBox With {.Location = New Point(80, 40), .Size = New Size(470, 20)}
     Public Txt相手先 As New TextBox With {.Location = New Point(80, 70), .Size = New Size(80, 20)}
     Public Lbl相手先名 As New Label With {.Location = New Point(170, 72), .Size = New Size(200, 20)}
+    Public Lbl掛残高 As New Label With {.Location = New Point(580, 72), .Size = New Size(200, 20)}
     Public Txt掛摘要文 As New TextBox With {.Location = New Point(450, 70), .Size = New Size(100, 20)}
     Public Txt担当者 As New TextBox With {.Location = New Point(640, 10), .Size = New Size(40, 20)}
     Public Txt部門 As New TextBox With {.Location = New Point(640, 40), .Size = New Size(40, 20)}
@@ -34,7 +35,7 @@ Public Class 会計_入力画面
         For I As Integer = 0 To 見出し.Length - 1
             Me.Controls.Add(New Label With {.Text = 見出し(I), .Location = 位置(I), .Size = New Size(60, 20)})
         Next
-        Me.Controls.AddRange(New Control() {Combo主処理, Txt日付, Txt伝票番号, Txt摘要文, Txt相手先, Lbl相手先名, Txt掛摘要文, Txt担当者, Txt部門, Grid仕訳, Grid商品, Com保存, Com削除, Com閉じる})
+        Me.Controls.AddRange(New Control() {Combo主処理, Txt日付, Txt伝票番号, Txt摘要文, Txt相手先, Lbl相手先名, Lbl掛残高, Txt掛摘要文, Txt担当者, Txt部門, Grid仕訳, Grid商品, Com保存, Com削除, Com閉じる})
         Grid仕訳.Columns.Add("貸借", "借/貸")
         Grid仕訳.Columns.Add("科目ID", "科目ID")
         Grid仕訳.Columns.Add("科目名", "科目名")
@@ -48,7 +49,7 @@ Public Class 会計_入力画面
         Grid商品.Rows.Add(30)
         AddHandler Grid仕訳.CellEndEdit, AddressOf Grid仕訳_CellEndEdit
         AddHandler Grid商品.CellEndEdit, AddressOf Grid商品_CellEndEdit
-        AddHandler Txt相手先.Leave, Sub() Lbl相手先名.Text = 相手先名(Txt相手先.Text)
+        AddHandler Txt相手先.Leave, Sub() 相手先表示()
     End Sub
 
     ''' <summary>入力モード "簡単入力" は 仕訳ID が登録番号、"修正入力" と "複写入力" は 主仕訳 の仕訳番号。</summary>
@@ -79,7 +80,7 @@ Public Class 会計_入力画面
         Txt伝票番号.Text = DEN
         Txt摘要文.Text = Trim(FMEMO)
         Txt相手先.Text = Trim(仕客ID)
-        Lbl相手先名.Text = 相手先名(仕客ID)
+        相手先表示()
         Txt掛摘要文.Text = Trim(TMEMO)
         Txt担当者.Text = 担当者
         Txt部門.Text = 部門AID
@@ -106,6 +107,16 @@ Public Class 会計_入力画面
         関数部0.データー入力中の規制開始()
         Me.Show()
         Me.BringToFront()
+    End Sub
+
+    ''' <summary>相手先の名前と、売掛・買掛の処理ならこの仕訳を除いた前回までの掛残高。</summary>
+    Private Sub 相手先表示()
+        Lbl相手先名.Text = 相手先名(Txt相手先.Text)
+        Lbl掛残高.Text = ""
+        If Trim(Txt相手先.Text) <> "" AndAlso (Combo主処理.Text Like "売掛*" Or Combo主処理.Text Like "買掛*") Then
+            Dim 月度 As String = If(IsDate(Txt日付.Text), CDate(Txt日付.Text).ToString("yyyyMM"), GLV.作業中月度)
+            Lbl掛残高.Text = "前回までの掛残高 " & Format(関数会計.FUM前回までの掛残高(Trim(Txt相手先.Text), If(入力モード = "修正入力", 仕訳ID, ""), 月度), "#,0")
+        End If
     End Sub
 
     Private Function 相手先名(ByVal 仕客ID As String) As String

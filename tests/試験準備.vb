@@ -17,6 +17,7 @@ Public Module 試験準備
         Environment.SetEnvironmentVariable("BRINOTOR_CLIENT", Nothing)
         Environment.SetEnvironmentVariable("BRINOTOR_TANTO", Nothing)
         スタート.起動準備()
+        BRINOTOR.My.MyProject.Forms.MDI親.Show()
         Return フォルダ
     End Function
 
