@@ -217,11 +217,13 @@ Public Class 帳簿_消費税額集計
         If DataGridView1.Rows.Count = 0 Then
             Exit Sub
         End If
+        DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
         If Option昇順.Checked = True Then
             DataGridView1.Sort(DataGridView1.Columns(対象列), System.ComponentModel.ListSortDirection.Ascending)
         Else
             DataGridView1.Sort(DataGridView1.Columns(対象列), System.ComponentModel.ListSortDirection.Descending)
         End If
+        DataGridView1.Rows.Add()
         DataGridView1.CurrentCell = DataGridView1(対象列, 0)
         MEM列 = 対象列
         Call 合計表示()
@@ -290,7 +292,7 @@ Public Class 帳簿_消費税額集計
         D_TBL.Clear()                                                       ' テーブルをクリア
         CM.Fill(D_TBL)                                                      ' データ アダプタの内容をデータテーブルに入れる
         DataGridView1.DataSource = Nothing
-        DataGridView1.DataSource = D_TBL
+        Call 一覧へ(D_TBL)
         Comキャンセル.Text = "閉じる"
         Call グリッドレイアウト()                           '表示用にカラムの設定
         Call 並べ替え(対象列)
@@ -376,7 +378,7 @@ Public Class 帳簿_消費税額集計
                 Exit Sub
             End If
             If fun既開フォームの監視("修正仕訳の") = 1 Then Exit Sub
-            Call 入力開始(MEM, "")
+            Call 入力開始(MEM, "修正入力")
         ElseIf 表示MODE = "相手先別" Then
             MEM = DataGridView1.Rows(行).Cells(1).Value
             If Trim(MEM) = "" Then
@@ -431,7 +433,7 @@ Public Class 帳簿_消費税額集計
         DataGridView1.ColumnHeadersDefaultCellStyle.BackColor = ヘッダー色
         DataGridView1.RowHeadersDefaultCellStyle.BackColor = ヘッダー色
         DataGridView1.GridColor = System.Drawing.ColorTranslator.FromOle(&H80FF80)
-        DataGridView1.AllowUserToAddRows = True
+        DataGridView1.AllowUserToAddRows = False '合計の行は 一覧へ が置く (Mono の新しい行は値を持てない)
         DataGridView1.ReadOnly = True
         DataGridView1.MultiSelect = False
         DataGridView1.RowHeadersWidth = 45                                                                      ' 前列見出し幅
@@ -453,7 +455,7 @@ Public Class 帳簿_消費税額集計
                 Case "訪問順"
                     column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     column.DefaultCellStyle.Format = "#,#"           '表示形式
-                    column.Width = 0
+                    column.Visible = False
                 Case "顧客名"
                     column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                     column.Width = 105
@@ -467,7 +469,7 @@ Public Class 帳簿_消費税額集計
                 Case "差益"
                     column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     column.DefaultCellStyle.Format = "#,#"           '表示形式
-                    column.Width = 0
+                    column.Visible = False
                 Case "税額" & SM1, "税額" & SM2, "税額" & SM3
                     column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     column.DefaultCellStyle.Format = "#,#  "         '表示形式
@@ -854,7 +856,7 @@ Public Class 帳簿_消費税額集計
         D_TBL.Clear()
         CM.Fill(D_TBL)                                                      ' データ アダプタの内容をデータテーブルに入れる
         DataGridView1.DataSource = Nothing
-        DataGridView1.DataSource = D_TBL
+        Call 一覧へ(D_TBL)
         Call 和暦の列を追加()
         Call グリッドレイアウト()
         Call 合計表示()

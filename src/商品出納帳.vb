@@ -1,6 +1,6 @@
 Imports System.Data.OleDb
 
-''' <summary>一つの商品の出納帳。仕訳の日付の順に、入出庫数と残数を並べる。</summary>
+''' <summary>一つの商品の出納帳。月度と仕訳の日付の順に、入出庫数と残数を並べる。</summary>
 Public Class 商品出納帳
     Inherits System.Windows.Forms.Form
 
@@ -30,7 +30,7 @@ Public Class 商品出納帳
         Lbl商品.Text = 商品ID & "  " & 品名
         Dim sql As String = "SELECT 主仕訳.日付, 商品出納帳.処理年月, 商品出納帳.仕訳番号, 商品出納帳.摘要文, 商品出納帳.仕客ID, 商品出納帳.数量, " &
             "商品出納帳.販売金額, 商品出納帳.税込金額, 商品出納帳.課税率 FROM 商品出納帳 LEFT JOIN 主仕訳 ON 商品出納帳.仕訳番号 = 主仕訳.仕訳番号 " &
-            "WHERE 商品出納帳.商品ID = ? ORDER BY 主仕訳.日付, 商品出納帳.仕訳番号, 商品出納帳.並順"
+            "WHERE 商品出納帳.商品ID = ? ORDER BY 商品出納帳.処理年月, 主仕訳.日付, 商品出納帳.仕訳番号, 商品出納帳.並順"
         Dim adapter As New OleDbDataAdapter(sql, GLV.CONS)
         adapter.SelectCommand.Parameters.AddWithValue("@商品ID", If(商品ID, ""))
         Dim dt As New DataTable

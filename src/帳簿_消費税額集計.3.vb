@@ -2,6 +2,21 @@ Imports System.Drawing.Printing
 
 Partial Public Class 帳簿_消費税額集計
 
+    ''' <summary>
+    ''' 集計した表を一覧に入れる。合計表示 は最後の行に合計を書くが、Mono の DataGridView は新しい行 (AllowUserToAddRows) に
+    ''' 値を持てないので、一覧は表から写し、最後に合計を書く行を一つ置く。並べ替え はこの行を外して並べ、また置く。
+    ''' </summary>
+    Private Sub 一覧へ(ByVal 表 As DataTable)
+        DataGridView1.Columns.Clear()
+        For Each C As DataColumn In 表.Columns
+            DataGridView1.Columns(DataGridView1.Columns.Add(C.ColumnName, C.ColumnName)).ValueType = C.DataType
+        Next
+        For Each R As DataRow In 表.Rows
+            DataGridView1.Rows.Add(R.ItemArray)
+        Next
+        DataGridView1.Rows.Add()
+    End Sub
+
     ''' <summary>売上・仕入の表の一頁 (縦 Y 頁目 × 横 X 頁目)。横 2 頁目からも先頭の列 (ID、氏名又は品名) を繰り返す。</summary>
     Private Sub 売上仕入一頁分印刷(ByVal EMM As PrintPageEventArgs, ByVal Y As Integer, ByVal X As Integer)
         Dim 列一覧 As New List(Of Integer)
