@@ -112,7 +112,7 @@ Namespace Global.System.Data.OleDb
 					N = Cmd.ExecuteNonQuery()
 				End Using
 				Dim M As Match = Regex.Match(SQL, "^\s*CREATE\s+TABLE\s+(?:IF\s+NOT\s+EXISTS\s+)?([^\s(]+)", RegexOptions.IgnoreCase)
-				If M.Success Then JetSql.日付トリガー作成(Connection.Sqlite, M.Groups(1).Value)
+				If M.Success Then JetSql.列トリガー作成(Connection.Sqlite, M.Groups(1).Value)
 				Return N
 			Finally
 				If 自前 Then Connection.Close()
@@ -239,21 +239,32 @@ Namespace Global.System.Data.OleDb
 			Return Nothing
 		End Function
 
-		''' <summary>Keeps every DATETIME column of a table in the one ISO form, whatever text a writer gives.</summary>
-		Friend Shared Sub 日付トリガー作成(ByVal C As SqliteConnection, ByVal テーブル名 As String)
+		''' <summary>
+		''' Keeps every DATETIME column of a table in the one ISO form, whatever text a writer gives, and stores a
+		''' number written as text with thousands separators ("1,234.5") in a numeric column as the number, as Jet does.
+		''' </summary>
+		Friend Shared Sub 列トリガー作成(ByVal C As SqliteConnection, ByVal テーブル名 As String)
 			テーブル名 = テーブル名.Trim("["c, "]"c, "`"c, """"c)
-			Dim 日付列 As New List(Of String)
+			Dim 列 As New List(Of String())
 			Using Cmd As New SqliteCommand("PRAGMA table_info(""" & テーブル名 & """)", C)
 				Using R As SqliteDataReader = Cmd.ExecuteReader()
 					While R.Read()
-						If R.GetString(2).ToUpperInvariant().StartsWith("DATE") Then 日付列.Add(R.GetString(1))
+						列.Add(New String() {R.GetString(1), R.GetString(2).ToUpperInvariant()})
 					End While
 				End Using
 			End Using
-			For Each S As String In 日付列
+			For Each S As String() In 列
+				Dim 名 As String = """" & S(0) & """"
+				Dim 式 As String
+				If S(1).StartsWith("DATE") Then
+					式 = "WHEN NEW." & 名 & " <> JETDATE(NEW." & 名 & ") BEGIN UPDATE """ & テーブル名 & """ SET " & 名 & " = JETDATE(" & 名 & ")"
+				ElseIf S(1) <> "INTEGER" AndAlso (S(1).StartsWith("REAL") OrElse S(1).StartsWith("DOUBLE") OrElse S(1).StartsWith("INT") OrElse S(1).StartsWith("SMALLINT")) Then
+					式 = "WHEN typeof(NEW." & 名 & ") = 'text' AND instr(NEW." & 名 & ", ',') > 0 BEGIN UPDATE """ & テーブル名 & """ SET " & 名 & " = REPLACE(" & 名 & ", ',', '')"
+				Else
+					Continue For
+				End If
 				For Each 種別 As String In {"INSERT", "UPDATE"}
-					Dim Name As String = """" & テーブル名 & "_" & S & "_" & 種別 & """"
-					Using Cmd As New SqliteCommand("CREATE TRIGGER IF NOT EXISTS " & Name & " AFTER " & 種別 & " ON """ & テーブル名 & """ WHEN NEW.""" & S & """ <> JETDATE(NEW.""" & S & """) BEGIN UPDATE """ & テーブル名 & """ SET """ & S & """ = JETDATE(""" & S & """) WHERE rowid = NEW.rowid; END", C)
+					Using Cmd As New SqliteCommand("CREATE TRIGGER IF NOT EXISTS """ & テーブル名 & "_" & S(0) & "_" & 種別 & """ AFTER " & 種別 & " ON """ & テーブル名 & """ " & 式 & " WHERE rowid = NEW.rowid; END", C)
 						Cmd.ExecuteNonQuery()
 					End Using
 				Next
