@@ -155,7 +155,7 @@ Partial Friend Class バーコードラベル作成_印刷
                 Exit Sub
             End If
             ' Printing more labels than the stock count is allowed after a Yes.
-            If Val(Txt印刷枚数.Text) > Val(Lbl前残.Text) Then
+            If Val(Txt印刷枚数.Text) > Funコンマ抜き金額(Lbl前残.Text) Then
                 MSGBOX回答 = MsgBox("印刷枚数が 在庫数より 多いですが よろしいですか", MsgBoxStyle.YesNo, )
                 If MSGBOX回答 = MsgBoxResult.No Then
                     Exit Sub

@@ -25,6 +25,7 @@ Public Class MDI親
         mnu帳簿.DropDownItems.Add("消費税額集計(&Z)", Nothing, Sub() 帳簿_消費税額集計.Show())
         mnu顧客.DropDownItems.Add("購入記録調べ(&K)", Nothing, Sub() 開く(顧客_購入記録調べ))
         mnu顧客.DropDownItems.Add("保有調べ(&H)", Nothing, Sub() 開く(顧客_保有調べ))
+        mnu商品.DropDownItems.Add("バーコードラベル作成(&B)", Nothing, Sub() バーコードラベル作成_印刷.Show())
         mnu予定.DropDownItems.Add("予定表編集(&E)", Nothing, AddressOf mnu予定表編集_Click)
         mnu予定.DropDownItems.Add("予定の確認(&K)", Nothing, Sub() 予定お知らせ.予定確認("強制"))
         mnu予定.DropDownItems.Add("カレンダー(&C)", Nothing, Sub() カレンダー表示.ShowDialog())

@@ -29,7 +29,10 @@ Partial Friend Class バーコードラベル作成_印刷
             Dim pToolStrip1 As System.Windows.Forms.ToolStrip = _
             TryCast(pPreviewD.Controls("toolStrip1"), ToolStrip)
 
-            If 印刷MODE = "テスト" Then
+            If pToolStrip1 Is Nothing Then
+                'Mono のプレビューは ToolStrip でなく ToolBar を持ち、その最初のボタンが印刷
+                pPreviewD.Controls.OfType(Of ToolBar)().First().Buttons(0).Visible = (印刷MODE = "テスト")
+            ElseIf 印刷MODE = "テスト" Then
                 'プリントボタン表示
                 pToolStrip1.Items("printToolStripButton").Visible = True
             Else
@@ -302,7 +305,7 @@ Public Class バーコード作成
 
         Dim ColorCod As Drawing.Color
         Dim InSWbrushColor As System.Drawing.SolidBrush
-        Dim rect As Rectangle
+        Dim rect As RectangleF
         Dim nBx As Single
         Dim nBy As Single
         Dim nBHEI As Single
@@ -324,7 +327,7 @@ Public Class バーコード作成
         nBy = Y1                        'SY
         nBHEI = NBW                     'EX
         nBWI = Y2 - Y1                  'EY
-        rect = New Rectangle(nBx, nBy, nBHEI, nBWI)
+        rect = New RectangleF(nBx, nBy, nBHEI, nBWI)
         If EMM Is Nothing Then
             GP.FillRectangle(InSWbrushColor, rect)
         Else

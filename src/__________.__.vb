@@ -157,15 +157,15 @@ Partial Friend Class バーコードラベル作成_印刷
             End Select
 
             ' The page is full. When printing, テスト mode stops after this one page; otherwise
-            ' another page is requested and the page number is advanced for the next PrintPage
-            ' call.
+            ' another page is requested, while labels are left, and the page number is advanced for
+            ' the next PrintPage call.
             If Yi >= 最大段数 Then '横指定の場合は単価指定の場合段数が４となっている
                 If PLM = "印刷" Then
                     If 印刷MODE = "テスト" Then
                         EMM.HasMorePages = False
                     Else
-                        EMM.HasMorePages = True
-                        Txt現在頁.Text = CType(Val(Txt現在頁.Text) + 1, String)
+                        EMM.HasMorePages = SC < 印刷片数MAX
+                        Txt現在頁.Text = If(EMM.HasMorePages, CType(Val(Txt現在頁.Text) + 1, String), "1")
                     End If
                 End If
                 Exit Do

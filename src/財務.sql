@@ -63,3 +63,9 @@ CREATE TABLE DM個別文データ (F_NAME TEXT COLLATE RTRIM, NO SMALLINT, コ�
 CREATE TABLE DM挨拶文データ (F_NAME TEXT COLLATE RTRIM, NO SMALLINT, コメント TEXT, 書体 TEXT, POSX REAL, POSY REAL, サイズ REAL, 色 INT, 表示有無 SMALLINT);
 CREATE TABLE DM画像データ (F_NAME TEXT COLLATE RTRIM, 画像ファイル名 TEXT, NO SMALLINT, 表示有無 SMALLINT, POSX REAL, POSY REAL, サイズX REAL, サイズY REAL);
 CREATE TABLE 抽出済み題名 (フアイル名 TEXT COLLATE RTRIM, 担当ID TEXT, 区分TBL TEXT);
+INSERT INTO バーコードラベル設定値 (NO, トップマージン, 左マージン, 横間隔, 縦間隔, ラベル高さ, ラベル幅, 最大列数, 最大段数,
+ 品名X, 品名Y, 品名FS, 品名FN, 品名FC, BCordX, BCordY, BCordFS, BCordFN, BCordFC, 売価X, 売価Y, 売価FS, 売価FN, 売価FC, 容量X, 容量Y, 容量FS, 容量FN, 容量FC,
+ 摘要1X, 摘要1Y, 摘要1FS, 摘要1FN, 摘要1FC, 摘要2X, 摘要2Y, 摘要2FS, 摘要2FN, 摘要2FC, 摘要3X, 摘要3Y, 摘要3FS, 摘要3FN, 摘要3FC, 摘要1有無, 摘要2有無, 摘要3有無)
+ VALUES (1, 10, 5, 0, 0, 38.1, 66.7, 3, 7,
+ 3, 2, 9, 'ＭＳ ゴシック', 0, 6, 16, 1.5, 'ＭＳ ゴシック', 0, 3, 8, 11, 'ＭＳ ゴシック', 0, 40, 8, 8, 'ＭＳ ゴシック', 0,
+ 40, 2, 7, 'ＭＳ ゴシック', 0, 3, 12, 7, 'ＭＳ ゴシック', 0, 40, 12, 7, 'ＭＳ ゴシック', 0, 1, 1, 0);
