@@ -9,9 +9,9 @@ Partial Public Class 顧客_DM印刷
         Dim W下絵 As Bitmap
 
         If Option年賀葉書.Checked Then
-            W下絵 = New Bitmap(My.Application.Info.DirectoryPath & "\年賀葉書.jpg")
+            W下絵 = New Bitmap(IO.Path.Combine(My.Application.Info.DirectoryPath, "年賀葉書.jpg"))
         Else
-            W下絵 = New Bitmap(My.Application.Info.DirectoryPath & "\普通葉書.jpg")
+            W下絵 = New Bitmap(IO.Path.Combine(My.Application.Info.DirectoryPath, "普通葉書.jpg"))
         End If
 
         If PLM = "画面" Then
@@ -323,7 +323,7 @@ Partial Public Class 顧客_DM印刷
         Call 各ボタン表示非表示()
         Call 最終頁表示()
 
-        Call 宛名ラベル_連続印刷("画面", , "枠有")
+        Call 宛名ラベル_連続印刷("画面", Nothing, "枠有")
 
         DataGridView1.Visible = False
 
@@ -353,7 +353,7 @@ Partial Public Class 顧客_DM印刷
 
         Call 各ボタン表示非表示()
 
-        Call 文面の単頁印刷("画面")
+        Call 文面の単頁印刷("画面", Nothing)
 
         Call 最終頁表示()
         待機.Close()          '' 待機を閉じる
@@ -416,7 +416,7 @@ Partial Public Class 顧客_DM印刷
             Option普通葉書.Checked = True
         End If
 
-        葉書_単頁印刷()
+        葉書_単頁印刷("画面", Nothing)
         Call 最終頁表示()
 
     End Sub
@@ -526,6 +526,7 @@ Partial Public Class 顧客_DM印刷
 
     End Sub
     Private Sub 封筒_単頁印刷(Optional ByVal PLM As String = "", Optional ByVal EMM As System.Drawing.Printing.PrintPageEventArgs = Nothing)
+        If PLM = "" Then PLM = If(EMM Is Nothing, "画面", "印刷")
         Dim W対象者 As Integer
         Dim W位置 As Integer
         Dim W郵便番号 As String = ""

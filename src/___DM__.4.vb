@@ -20,6 +20,7 @@ Partial Public Class 顧客_DM印刷
         DataGridView1.Visible = False
     End Sub
     Private Sub 顧客台帳_単頁印刷(ByVal PLM As String, ByVal EMM As System.Drawing.Printing.PrintPageEventArgs)
+        If PLM = "" Then PLM = If(EMM Is Nothing, "画面", "印刷")
         Dim Z As Integer
         Dim 現在位置 As String = ""
 
@@ -45,6 +46,7 @@ Partial Public Class 顧客_DM印刷
         End If
     End Sub
     Private Sub 顧客台帳_連続印刷(ByVal PLM As String, ByVal EMM As System.Drawing.Printing.PrintPageEventArgs)
+        If PLM = "" Then PLM = If(EMM Is Nothing, "画面", "印刷")
         Dim Z As Integer
         Dim 現在位置 As String = ""
         Dim 開始位置 As Integer
@@ -75,6 +77,7 @@ Partial Public Class 顧客_DM印刷
         Txt現在頁.Text = MEM開始頁
     End Sub
     Public Sub 顧客台帳一名分出力(ByVal 客ID As String, ByVal PLM As String, ByVal EMM As System.Drawing.Printing.PrintPageEventArgs)
+        If PLM = "" Then PLM = If(EMM Is Nothing, "画面", "印刷")
         Dim G As System.Drawing.Graphics = Nothing
         Dim ImageP1w As System.Drawing.Bitmap = Nothing
 

@@ -257,7 +257,7 @@ Partial Public Class 顧客_DM印刷
         '年賀ふぁいるを読み込む
         If 表示有無 = 1 Then
             On Error Resume Next
-            BMP = New Bitmap(GFD1 & "ZUG\" & ファイル名)
+            BMP = New Bitmap(IO.Path.Combine(GFD1, "ZUG", ファイル名))
             If PLM = "画面" Then
                 GP.DrawImage(BMP, XP, YP, XSI, YSI)
             Else

@@ -448,6 +448,7 @@ Partial Public Class 顧客_DM印刷
         End If
     End Sub
     Private Sub 葉書_単頁印刷(ByVal PLM As String, ByVal EMM As System.Drawing.Printing.PrintPageEventArgs)
+        If PLM = "" Then PLM = If(EMM Is Nothing, "画面", "印刷")
         Dim 客ID As String = ""
         Dim 家族名 As String = ""
         Dim K1 As Integer

@@ -177,7 +177,7 @@ Partial Public Class 顧客_DM文面編集
                     Try
                         ' PICImage keeps the full image. Image.FromFile keeps the file open for as
                         ' long as the image lives.
-                        PICImage(POS) = System.Drawing.Image.FromFile(GFD1 & "ZUG\" & WKFNAME)
+                        PICImage(POS) = System.Drawing.Image.FromFile(IO.Path.Combine(GFD1, "ZUG", WKFNAME))
                         Picture画像(POS).Image = Nothing
                         Picture画像(POS).SizeMode = PictureBoxSizeMode.StretchImage
                         Picture画像(POS).Image = PICImage(POS)
@@ -187,7 +187,7 @@ Partial Public Class 顧客_DM文面編集
                         Dim GR As Graphics
                         Dim myMemoryImage As Image
                         GR = Graphics.FromImage(Picture画像(POS).Image)
-                        myMemoryImage = New Bitmap(GFD1 & "ZUG\" & WKFNAME)
+                        myMemoryImage = New Bitmap(IO.Path.Combine(GFD1, "ZUG", WKFNAME))
                         GR.DrawImage(myMemoryImage, 0, 0, Picture画像(POS).Width, Picture画像(POS).Height)
 
                     Catch ex As Exception

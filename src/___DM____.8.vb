@@ -7,6 +7,7 @@ Partial Public Class 顧客_DM文面編集
 
         ' Runs before the caller's values are applied, so the assignments below override anything
         ' it puts in these controls.
+        RemoveHandler Me.Load, AddressOf 顧客_DM文面編集_2_Load
         Call 顧客_DM文面編集_2_Load(Me, System.EventArgs.Empty) '旧フォームロードプロシージャー呼出
 
         編集MODE = MODE0

@@ -329,7 +329,7 @@ Partial Public Class 顧客_封筒宛名位置編集
             If FNAME <> "" Then
                 Lbl取得先フォルダ(K).Text = 読込先DR & "ZUG\" & FNAME
                 Try
-                    PICImage(K) = Image.FromFile(読込先DR & "ZUG\" & FNAME)
+                    PICImage(K) = Image.FromFile(IO.Path.Combine(読込先DR, "ZUG", FNAME))
                     Picture画像(K).Image = Nothing
 
                     Picture画像(K).SizeMode = PictureBoxSizeMode.StretchImage
@@ -339,7 +339,7 @@ Partial Public Class 顧客_封筒宛名位置編集
                     ' already set for that logo stay.
                     Picture画像(K).Image = New Bitmap(Picture画像(K).Size.Width, Picture画像(K).Size.Height)
                     With System.Drawing.Graphics.FromImage(Picture画像(K).Image)
-                        Dim bmp As New Bitmap(読込先DR & "ZUG\" & FNAME)
+                        Dim bmp As New Bitmap(IO.Path.Combine(読込先DR, "ZUG", FNAME))
                         .DrawImage(bmp, 0, 0, Picture画像(K).Width, Picture画像(K).Height)
                     End With
                 Catch ex As Exception
