@@ -288,7 +288,7 @@ Partial Public Class 顧客_DM印刷
     Private Sub DataGridView1_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
 
         If 行NO < 0 Then
-        ElseIf 行NO < DataGridView1.Rows.Count Then
+        ElseIf 行NO < DataGridView1.Rows.Count AndAlso DataGridView1.CurrentCell IsNot DataGridView1.Rows(行NO).Cells("氏名") Then
             DataGridView1.CurrentCell = DataGridView1.Rows(行NO).Cells("氏名")
         End If
 

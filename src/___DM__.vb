@@ -29,6 +29,7 @@ Partial Public Class 顧客_DM印刷
                 Exit Sub
             End If
             印刷数MODE = "一部"
+            Txt現在頁.Text = "1"
         Else
             印刷数MODE = "全部"
         End If

@@ -315,14 +315,14 @@ LOOP5:
                 ' Flag and key columns stay in the bound table for later use but are hidden.
                 Case "ID2"
                     c.Visible = False
-                    c.Width = 0
+                    c.Width = c.MinimumWidth
                 Case "抽出個別"
                     c.Visible = False
-                    c.Width = 0
+                    c.Width = c.MinimumWidth
 
                 Case "抽出個人"
                     c.Visible = False
-                    c.Width = 0
+                    c.Width = c.MinimumWidth
 
                 Case "顧客ID"
                     c.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter

@@ -1,0 +1,161 @@
+Imports BRINOTOR.My
+
+Public Class DM印刷Test
+
+    Private Shared Sub 顧客を入れる(ByVal 人数 As Integer)
+        For I As Integer = 1 To 人数
+            実行("INSERT INTO MT_顧客台帳 (顧客ID, 氏名, 顧客かな名, 郵便番号, 新住所, 電話番号2, 客層, 訪問順, 担当ID) VALUES (?, ?, ?, '1230004', '東京都千代田区丸の内一丁目', '03-0000-0000', 'A', ?, ?)",
+                 Format(I, "000000"), "顧客" & StrConv(CStr(I), VbStrConv.Wide) & " 太郎", "ｺｷｬｸ" & I, I, CStr(I Mod 2))
+        Next
+    End Sub
+
+    ''' <summary>リストを DM印刷入口 で開く。全顧客 のリストは前に一度 DM印刷 を開いた時に出来ている。</summary>
+    Private Shared Function 開く(ByVal リスト As String) As 顧客_DM印刷
+        If 顧客抽出SUB.FUN抽出済みファイルの有無("全顧客") = 1 Then 顧客抽出SUB.全顧客のファイル作成("全顧客")
+        Dim F As 顧客_DM印刷 = MyProject.Forms.顧客_DM印刷
+        F.DM印刷入口(リスト)
+        Return F
+    End Function
+
+    <Fact>
+    Public Sub 抽出で種類のリストを作りDM印刷で開き名前の誤りは断る()
+        新しいデータで起動()
+        顧客を入れる(3)
+        実行("INSERT INTO 購入記録 (顧客ID, 商品ID, 購入価格, ポイント数) VALUES ('000001', '1', 1000, 1), ('000001', '2', 2500, 2), ('000003', '1', 300, 0)")
+        Dim 抽出 As 顧客_抽出 = MyProject.Forms.顧客_抽出
+        抽出.Show()
+        抽出.Combo種類.SelectedItem = "買上累計"
+        抽出.Txtリスト名.Text = "1番目"
+        モーダル操作(答える(DialogResult.OK))
+        抽出.Com抽出.PerformClick()
+        Assert.Equal(1, 顧客抽出SUB.FUN抽出済みファイルの有無("1番目"))
+        抽出.Txtリスト名.Text = "上得意"
+        抽出.Com抽出.PerformClick()
+        Dim F As 顧客_DM印刷 = MyProject.Forms.顧客_DM印刷
+        Assert.Equal("上得意", F.Comb抽出済み名簿.Text)
+        Assert.Equal("買上累計", 顧客抽出SUB.FUN抽出データのタイプ("上得意"))
+        Assert.Equal(3500.0, 表("SELECT お買上累計 FROM 上得意 WHERE 顧客ID = '000001'").Rows(0)(0))
+        Assert.Equal(2, F.DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 全顧客のリストは無ければ作られ営業マン用は担当の顧客だけ()
+        新しいデータで起動()
+        顧客を入れる(4)
+        Dim F As 顧客_DM印刷 = MyProject.Forms.顧客_DM印刷
+        F.Show()
+        Assert.Equal("全顧客", F.Comb抽出済み名簿.Text)
+        Assert.Equal(4, F.DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow))
+        F.Close()
+        Environment.SetEnvironmentVariable("BRINOTOR_CLIENT", "営業マン用")
+        Environment.SetEnvironmentVariable("BRINOTOR_TANTO", "1")
+        スタート.起動準備()
+        F = 開く("全顧客")
+        Assert.Equal({"000001", "000003"}, F.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).Select(Function(R) CStr(R.Cells("顧客ID").Value)).OrderBy(Function(X) X).ToArray())
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 対象の反転と変更禁止と名前の変更と削除()
+        新しいデータで起動()
+        顧客を入れる(2)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        顧客抽出SUB.リスト作成("旧案内", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        F.COM対象者反転.PerformClick()
+        Assert.Equal(0, 表("SELECT SUM(抽出個別) FROM 案内先").Rows(0)(0))
+        クリック(F.Checkリスト変更禁止)
+        Assert.Equal("変更禁止", 表("SELECT 担当ID FROM 抽出済み題名 WHERE フアイル名 = '案内先'").Rows(0)(0))
+        モーダル操作(答える(DialogResult.OK))
+        F.COM対象者反転.PerformClick()
+        Assert.Equal(0, 表("SELECT SUM(抽出個別) FROM 案内先").Rows(0)(0))
+        クリック(F.Checkリスト変更禁止)
+        モーダル操作(Sub(G)
+                       CType(G, 顧客_抽出済み名簿名の変更).Txt新名.Text = "年末案内"
+                       CType(G, 顧客_抽出済み名簿名の変更).Com変更.PerformClick()
+                   End Sub)
+        マウス押す(F.Comb抽出済み名簿, MouseButtons.Right)
+        Assert.Equal("年末案内", F.Comb抽出済み名簿.Text)
+        Assert.Equal(2, 表("SELECT * FROM 年末案内").Rows.Count)
+        モーダル操作(Sub(G)
+                       Dim 画面 As 補_不要リストの削除 = G
+                       画面.CheckedListBox1.SetItemChecked(画面.CheckedListBox1.Items.IndexOf("旧案内"), True)
+                       画面.Com削除.PerformClick()
+                   End Sub)
+        マウス押す(F.Com削除, MouseButtons.Right)
+        Assert.Equal(1, 顧客抽出SUB.FUN抽出済みファイルの有無("旧案内"))
+        Assert.ThrowsAny(Of Exception)(Sub() 表("SELECT * FROM 旧案内"))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 宛名ラベルは一枚目に升目の数だけ刷りデモ用では一頁だけ()
+        新しいデータで起動()
+        顧客を入れる(14)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        マウス押す(F.Optラベル, MouseButtons.Left)
+        Assert.NotNull(F.Picture1.Image)
+        Dim 前 As String() = 印刷済みPDF()
+        F.Txt現在頁.Text = "2"
+        モーダル操作(答える(DialogResult.Yes), 答える(DialogResult.Yes))
+        マウス押す(F.Com全印刷, MouseButtons.Left)
+        Dim 頁数 As Integer
+        Dim 文字 As String = 印刷を待つ(前, 頁数)
+        Assert.Equal(1, 頁数)
+        Assert.Contains("顧客１ 太郎 様", 文字)
+        Assert.DoesNotContain("顧客１３", 文字)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 葉書と氏名の一覧と顧客台帳を画面に出し表示頁を刷る()
+        新しいデータで起動()
+        顧客を入れる(3)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        マウス押す(F.Opt葉書, MouseButtons.Left)
+        Assert.NotNull(F.Picture文面内側.Image)
+        マウス押す(F.OPT氏名のみ, MouseButtons.Left)
+        Assert.NotNull(F.Picture1.Image)
+        Dim 前 As String() = 印刷済みPDF()
+        モーダル操作(答える(DialogResult.Yes))
+        マウス押す(F.Com表示頁印刷, MouseButtons.Left)
+        Dim 頁数 As Integer
+        Dim 文字 As String = 印刷を待つ(前, 頁数)
+        Assert.Contains("顧客２ 太郎", 文字)
+        F.Picture1.Image = Nothing
+        マウス押す(F.Opt顧客台帳, MouseButtons.Left)
+        Assert.NotNull(F.Picture1.Image)
+        前 = 印刷済みPDF()
+        モーダル操作(答える(DialogResult.Yes))
+        マウス押す(F.Com表示頁印刷, MouseButtons.Left)
+        文字 = 印刷を待つ(前, 頁数)
+        Assert.Contains("顧 客 台 帳", 文字)
+        Assert.Contains("丸の内", 文字)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub デモ用では二頁目からの表示頁は刷らない()
+        新しいデータで起動()
+        顧客を入れる(3)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        マウス押す(F.OPT氏名のみ, MouseButtons.Left)
+        F.Txt現在頁.Text = "2"
+        Dim 前 As String() = 印刷済みPDF()
+        Dim 断り As Integer = 0
+        モーダル操作(Sub(G)
+                       断り += 1
+                       G.DialogResult = DialogResult.OK
+                   End Sub)
+        マウス押す(F.Com表示頁印刷, MouseButtons.Left)
+        Threading.Thread.Sleep(1500)
+        Assert.Equal(1, 断り)
+        Assert.Empty(印刷済みPDF().Except(前))
+        F.Close()
+    End Sub
+
+End Class
