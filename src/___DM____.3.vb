@@ -674,7 +674,7 @@ Partial Public Class 顧客_DM文面編集
         If KeyAscii = System.Windows.Forms.Keys.Return Then
             BEEP音(eventArgs)
             POS_NEXT = POS_MOTO + 1
-            If POS_NEXT > 9 Then
+            If POS_NEXT > 共通文数MAX Then
                 POS_NEXT = 0
 
             End If

@@ -96,6 +96,7 @@ Partial Public Class 顧客_DM文面編集
         Txtロゴ横幅(K).Visible = True
         'イベント追加
         AddHandler Txtロゴ横幅(K).Leave, AddressOf Txtロゴ横幅_Leave
+        AddHandler Txtロゴ横幅(K).Enter, AddressOf Txtロゴ横幅_Enter
         AddHandler Txtロゴ横幅(K).KeyPress, AddressOf Txtロゴ横幅_KeyPress
 
         '子コントロールを作る（4）「ロゴの高さ・入力欄」
@@ -116,6 +117,7 @@ Partial Public Class 顧客_DM文面編集
         Txtロゴ高さ(K).Visible = True
         'イベント追加
         AddHandler Txtロゴ高さ(K).Leave, AddressOf Txtロゴ高さ_Leave
+        AddHandler Txtロゴ高さ(K).Enter, AddressOf Txtロゴ高さ_Enter
         AddHandler Txtロゴ高さ(K).KeyPress, AddressOf Txtロゴ高さ_KeyPress
 
         '子コントロールを作る（5）「ロゴのX座標・入力欄」

@@ -185,7 +185,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         If KeyAscii = 13 Then
             BEEP音(E)
             newIndex = Index + 1
-            If newIndex > 9 Then newIndex = 0
+            If newIndex > 宛名文数MAX Then newIndex = 0
             Txt宛名文(newIndex).Focus()
         End If
     End Sub
@@ -258,7 +258,7 @@ Partial Public Class 顧客_封筒宛名位置編集
                 Txt_位置X(Index).Text = IIf(IsDBNull(DT.Rows(I)("POSX")), 0, DT.Rows(I)("POSX"))
                 Txt_位置Y(Index).Text = IIf(IsDBNull(DT.Rows(I)("POSY")), 0, DT.Rows(I)("POSY"))
 
-                MJ = DT.Rows(I)("サイズ")
+                MJ = IIf(IsDBNull(DT.Rows(I)("サイズ")), "12", DT.Rows(I)("サイズ"))
                 Call コンボボックスに追加(Combo宛名文字サイズ(Index), MJ)
                 ' The three change handlers are detached while stored values are written in, so
                 ' loading does not run their focus moves (size → font → text box) or rebuild fonts

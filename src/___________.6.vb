@@ -82,6 +82,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         Me.Txtロゴ横幅(K).BringToFront()
         Me.Txtロゴ横幅(K).Visible = True
         AddHandler Me.Txtロゴ横幅(K).Leave, New EventHandler(AddressOf Txtロゴ横幅_Leave)
+        AddHandler Me.Txtロゴ横幅(K).Enter, New EventHandler(AddressOf Txtロゴ横幅_Enter)
         AddHandler Me.Txtロゴ横幅(K).KeyPress, New KeyPressEventHandler(AddressOf Txtロゴ横幅_KeyPress)
 
         Me.Txtロゴ高さ(K) = New System.Windows.Forms.TextBox
@@ -99,6 +100,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         Me.Txtロゴ高さ(K).BringToFront()
         Me.Txtロゴ高さ(K).Visible = True
         AddHandler Me.Txtロゴ高さ(K).Leave, New EventHandler(AddressOf Txtロゴ高さ_Leave)
+        AddHandler Me.Txtロゴ高さ(K).Enter, New EventHandler(AddressOf Txtロゴ高さ_Enter)
         AddHandler Me.Txtロゴ高さ(K).KeyPress, New KeyPressEventHandler(AddressOf Txtロゴ高さ_KeyPress)
 
         Me.Txtロゴ_X(K) = New System.Windows.Forms.TextBox
