@@ -200,7 +200,7 @@ Partial Public Class 顧客_DM印刷
     Private Sub 共通文の一文章のみ印刷(ByVal GP As Graphics, ByVal EMM As PrintPageEventArgs, ByVal PLM As String, ByVal X As Single, ByVal Y As Single, ByVal サイズ As Single, ByVal 色 As Double, ByVal 書体 As String, ByVal 文字列 As String, ByVal 文字向き As Short, ByVal 縮小率 As Single, ByRef 範囲外文字 As String)
         If 文字列 Is Nothing OrElse Trim(文字列) = "" Then Exit Sub
         Dim G As Graphics = 描画先(GP, EMM, PLM)
-        Dim 頁 As RectangleF = If(PLM = "画面", New RectangleF(0, 0, Picture文面内側.Width, Picture文面内側.Height), G.VisibleClipBounds)
+        Dim 頁 As RectangleF = If(PLM = "画面", New RectangleF(0, 0, Picture文面内側.Width, Picture文面内側.Height), CType(EMM.PageBounds, RectangleF))
         If X < 頁.Left OrElse Y < 頁.Top OrElse X >= 頁.Right OrElse Y >= 頁.Bottom Then
             範囲外文字 = 文字列
             Exit Sub
