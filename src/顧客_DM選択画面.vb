@@ -280,10 +280,11 @@ Public Class 顧客リスト印刷
         Do While 次の行 < 一覧.Rows.Count AndAlso Y + 行高 < EMM.MarginBounds.Bottom
             Dim R As DataGridViewRow = 一覧.Rows(次の行)
             次の行 += 1
-            If R.IsNewRow OrElse Not R.Visible Then Continue Do
+            If R.IsNewRow Then Continue Do
             X = EMM.MarginBounds.Left
             For Each C As DataGridViewColumn In 列
-                G.DrawString(R.Cells(C.Index).FormattedValue?.ToString(), 字, Brushes.Black, New RectangleF(X, Y, C.Width * 縮尺, 行高))
+                Dim V As Object = R.Cells(C.Index).Value
+                G.DrawString(If(V Is Nothing OrElse IsDBNull(V), "", Format(V, C.DefaultCellStyle.Format)), 字, Brushes.Black, X, Y)
                 X += C.Width * 縮尺
             Next
             Y += 行高

@@ -90,6 +90,49 @@ Public Class DM印刷Test
     End Sub
 
     <Fact>
+    Public Sub 一人を対象から外し一覧表を刷る()
+        新しいデータで起動()
+        顧客を入れる(3)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        Dim 行 As Integer = F.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells("顧客ID").Value) = "000002").Index
+        GetType(DataGridView).GetMethod("OnCellMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.DataGridView1,
+            New Object() {New DataGridViewCellMouseEventArgs(1, 行, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+        Assert.Equal(0, 表("SELECT 抽出個別 FROM 案内先 WHERE 顧客ID = '000002'").Rows(0)(0))
+        Assert.Equal("2", Trim(F.Lbl対象者総数.Text))
+        Dim 前 As String() = 印刷済みPDF()
+        モーダル操作(答える(DialogResult.Yes))
+        マウス押す(F.com一覧表印刷, MouseButtons.Left)
+        Dim 頁数 As Integer
+        Dim 文字 As String = 印刷を待つ(前, 頁数)
+        Assert.Contains("案内先", 文字)
+        Assert.Contains("顧客３ 太郎", 文字)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 宛名ラベルの用紙を変えて保存すると既定になり画面のラベルが変わる()
+        新しいデータで起動()
+        顧客を入れる(3)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        マウス押す(F.Optラベル, MouseButtons.Left)
+        モーダル操作(Sub(G)
+                       Dim 画面 As 顧客_ラベル用紙設定 = G
+                       画面.Txt番号.Text = "2"
+                       画面.Grid寸法.Rows(6).Cells("値").Value = 2
+                       画面.Grid寸法.Rows(7).Cells("値").Value = 5
+                       画面.Comテスト.PerformClick()
+                       Assert.Equal(2S, 欄(F, "最大列数"))
+                       画面.Com保存.PerformClick()
+                   End Sub)
+        F.COMラベル用紙設定.PerformClick()
+        Assert.Equal("2", 各種設定値.Fun各種設定値読込み("宛名ラベル規定値"))
+        Assert.Equal(5, 表("SELECT 最大段数 FROM ラベル設定値 WHERE [NO] = 2").Rows(0)(0))
+        F.Close()
+    End Sub
+
+    <Fact>
     Public Sub 宛名ラベルは一枚目に升目の数だけ刷りデモ用では一頁だけ()
         新しいデータで起動()
         顧客を入れる(14)

@@ -28,6 +28,36 @@ Public Class バーコードTest
         F.Com保存.PerformClick()
     End Sub
 
+    ''' <summary>画面の見本の 列 番目 (0 から)、段 番目のラベルの中ほどをマウスで押す。</summary>
+    Private Shared Sub ラベルを押す(ByVal F As バーコードラベル作成_印刷, ByVal 列 As Integer, ByVal 段 As Integer, ByVal ボタン As MouseButtons)
+        Dim 倍 As Single = 欄(F, "PIEXL変換")
+        Dim X As Single = (CSng(欄(F, "ラベルLEFT")) + (CSng(欄(F, "横間隔")) + CSng(欄(F, "ラベル幅"))) * 列 + CSng(欄(F, "ラベル幅")) / 2) * 倍
+        Dim Y As Single = (CSng(欄(F, "ラベルTOP")) + (CSng(欄(F, "縦間隔")) + CSng(欄(F, "ラベル高さ"))) * 段 + CSng(欄(F, "ラベル高さ")) / 2) * 倍
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.Picture1, New Object() {New MouseEventArgs(ボタン, 1, CInt(X), CInt(Y), 0)})
+    End Sub
+
+    <Fact>
+    Public Sub 見本のラベルを選んで変え消す()
+        新しいデータで起動()
+        顧客と商品を入れる()
+        Dim F As バーコードラベル作成_印刷 = 開く()
+        三枚保存する(F)
+        ラベルを押す(F, 1, 0, MouseButtons.Left)
+        Assert.Equal("変更", F.Lbl編集モード.Text)
+        Dim 選んだ As String = F.Lblバーコード.Text
+        Assert.Equal("2000000000022", 選んだ)
+        F.Txt容量.Text = "32型"
+        モーダル操作(答える(DialogResult.Yes))
+        F.Com保存.PerformClick()
+        Assert.Equal("32型", 表("SELECT 容量 FROM バーコードラベル編集用TBL WHERE バーコード = ?", 選んだ).Rows(0)(0))
+        Assert.Equal(" ", 表("SELECT 容量 FROM バーコードラベル編集用TBL WHERE バーコード = '2000000000015'").Rows(0)(0))
+        ラベルを押す(F, 0, 0, MouseButtons.Left)
+        モーダル操作(答える(DialogResult.Yes))
+        F.Com削除.PerformClick()
+        Assert.Equal({"2000000000022", "2000000000039"}, 表("SELECT バーコード FROM バーコードラベル編集用TBL ORDER BY バーコード").Rows.Cast(Of DataRow).Select(Function(R) CStr(R(0))).ToArray())
+        F.Close()
+    End Sub
+
     <Fact>
     Public Sub 作業中の日付の税率と既定の用紙で開く()
         新しいデータで起動()
