@@ -40,6 +40,21 @@ Public Class DM文面編集Test
     End Sub
 
     <Fact>
+    Public Sub 抽出区分を変えると個別文の項目がその種類のものになる()
+        新しいデータで起動()
+        Dim 前 As String() = Nothing, 後 As String() = Nothing
+        編集する("新規", "", Sub(F)
+                             Dim 個別 As TextBox() = 欄(F, "Txt個別文章")
+                             前 = 個別.Select(Function(T) T.Text).ToArray()
+                             F.Combo抽出区分.SelectedItem = "買上累計"
+                             後 = 個別.Select(Function(T) T.Text).ToArray()
+                             F.Comキャンセル.PerformClick()
+                         End Sub)
+        Assert.DoesNotContain(前, Function(X) X.Contains("お買上の額"))
+        Assert.Equal("お買上の額", Trim(後(2)))
+    End Sub
+
+    <Fact>
     Public Sub 取消しはキャンセルを返し何も書かない()
         新しいデータで起動()
         Dim 名 As String = 編集する("新規", "", Sub(F)

@@ -60,6 +60,27 @@ Public Class 予定Test
     End Sub
 
     <Fact>
+    Public Sub 予定編集で予定表を開き閉じると知らせを読み直す()
+        新しいデータで起動()
+        Dim 開いた As Boolean = False
+        Dim 今日 As New List(Of String)
+        モーダル操作(Sub(F)
+                       Dim 画面 As 予定お知らせ = F
+                       画面.Com予定編集.PerformClick()
+                       今日.AddRange(画面.List1.Items.Cast(Of Object).Select(Function(X) X.ToString()))
+                       F.Close()
+                   End Sub,
+                   Sub(F)
+                       開いた = TypeOf F Is 予定カレンダー日々
+                       実行("INSERT INTO 予定_日常 (予定ID, 年月日, 開始時刻, 担当者, 用件内訳) VALUES ('00000001', ?, '10:00', '0', '追加した用件')", Today)
+                       F.Close()
+                   End Sub)
+        MyProject.Forms.予定お知らせ.予定確認("強制")
+        Assert.True(開いた)
+        Assert.Contains(今日, Function(X) X.Contains("追加した用件"))
+    End Sub
+
+    <Fact>
     Public Sub 本日の予定一覧を印刷すると頁を分けて全部の行が出る()
         新しいデータで起動()
         For I As Integer = 1 To 40

@@ -40,4 +40,41 @@ Public Class 封筒編集Test
         Assert.Equal("長3", 名)
     End Sub
 
+    Private Shared Function フォルダーを選ぶ(ByVal 先 As String) As Action(Of Form)
+        Return Sub(G)
+                   Dim 画面 As 補_エクスポート先変更 = G
+                   画面.Lblフォルダ.Text = 先
+                   画面.Com設定完了.PerformClick()
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub 控えの封筒宛名用データへ書き出し読み戻す()
+        Dim フォルダ As String = 新しいデータで起動()
+        Dim 控え As String = フォルダ & "控え"
+        IO.Directory.CreateDirectory(控え)
+        Dim 戻した As String = ""
+        編集する("長3", Sub(G)
+                          Dim F As 顧客_封筒宛名位置編集 = G
+                          Dim 文 As TextBox() = 欄(F, "Txt宛名文")
+                          文(40).Text = "御中"
+                          マウス押す(F.Com保存, MouseButtons.Right)
+                          F.COM控え保存.PerformClick()
+                          文(40).Text = "様方"
+                          F.COM控え読出し.PerformClick()
+                          戻した = 文(40).Text
+                          F.Comキャンセル.PerformClick()
+                      End Sub, フォルダーを選ぶ(控え), 答える(DialogResult.Yes), 答える(DialogResult.OK), フォルダーを選ぶ(控え), 答える(DialogResult.Yes))
+        Assert.Equal("御中", 戻した)
+        Dim 元 As String = GLV.CONS
+        GLV.CONS = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & 控え & "/封筒宛名用データ.mdb"
+        Try
+            Assert.Equal("御中", 表("SELECT コメント FROM 封筒宛名データ WHERE 封筒タイプ = '長3' AND [NO] = 40").Rows(0)(0))
+            Assert.Equal(1, 表("SELECT * FROM 封筒向きデータ").Rows.Count)
+        Finally
+            GLV.CONS = 元
+        End Try
+        Assert.Equal(0, 表("SELECT * FROM 封筒宛名データ WHERE コメント = '御中'").Rows.Count)
+    End Sub
+
 End Class
