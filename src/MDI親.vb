@@ -18,7 +18,7 @@ Public Class MDI親
         Me.Text = "BRINOTOR " & GLV.楽店務版名
         Me.IsMdiContainer = True
         Me.WindowState = FormWindowState.Maximized
-        Me.ClientSize = New Size(1024, 720)
+        Me.ClientSize = New Size(1260, 900)
         mnu毎日のデーター入力.DropDownItems.Add("仕訳簡単入力(&N)", Nothing, Sub() 仕訳簡単入力.入力())
         mnu毎日のデーター入力.DropDownItems.Add("仕訳簡単入力の編集(&E)", Nothing, Sub() 仕訳簡単入力.編集())
         mnu毎日のデーター入力.DropDownItems.Add("仕訳データーの修正(&S)", Nothing, Sub() 開く(仕訳データー修正))
