@@ -40,6 +40,20 @@ Public Class DM印刷Test
     End Sub
 
     <Fact>
+    Public Sub 購入記録のリストは記録ごとに品名と価格を並べる()
+        新しいデータで起動()
+        顧客を入れる(2)
+        実行("INSERT INTO MT_分類1 VALUES ('0001', '家電')")
+        実行("INSERT INTO 購入記録 (顧客ID, 商品ID, 分類1ID, 品名, 購入年月日, 購入価格, 入出庫数) VALUES ('000001', '1', '0001', '洗濯機', '2026/10/01', 80000, 1), ('000002', '2', '0001', '冷蔵庫', '2026/11/01', 120000, 1)")
+        顧客抽出SUB.リスト作成("家電客", "購入記録")
+        Dim F As 顧客_DM印刷 = 開く("家電客")
+        Dim 行 = F.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).ToList()
+        Assert.Equal(2, 行.Count)
+        Assert.Contains(行, Function(R) CStr(R.Cells("品名").Value) = "冷蔵庫" AndAlso Val(R.Cells("購入価格").Value) = 120000 AndAlso CStr(R.Cells("品種").Value) = "家電")
+        F.Close()
+    End Sub
+
+    <Fact>
     Public Sub 全顧客のリストは無ければ作られ営業マン用は担当の顧客だけ()
         新しいデータで起動()
         顧客を入れる(4)
