@@ -195,6 +195,23 @@ Public Class DM印刷Test
     End Sub
 
     <Fact>
+    Public Sub 見本は頁を送り戻す()
+        新しいデータで起動()
+        顧客を入れる(20)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        マウス押す(F.Optラベル, MouseButtons.Left)
+        Assert.Equal("2", Trim(F.Lbl総頁数.Text))
+        Dim 一頁目 As Image = F.Picture1.Image
+        F.Comダウン.PerformClick()
+        Assert.Equal("2", F.Txt現在頁.Text)
+        Assert.NotSame(一頁目, F.Picture1.Image)
+        F.Comアップ.PerformClick()
+        Assert.Equal("1", F.Txt現在頁.Text)
+        F.Close()
+    End Sub
+
+    <Fact>
     Public Sub デモ用では二頁目からの表示頁は刷らない()
         新しいデータで起動()
         顧客を入れる(3)

@@ -213,6 +213,18 @@ Public Class バーコードTest
     End Sub
 
     <Fact>
+    Public Sub 縮小率を変えると見本の大きさが変わる()
+        新しいデータで起動()
+        Dim F As バーコードラベル作成_印刷 = 開く()
+        F.Combo縮小率.SelectedItem = "100"
+        Dim 百 As Integer = F.Picture1.Width
+        F.Combo縮小率.SelectedItem = "200"
+        Assert.InRange(F.Picture1.Width, 百 * 2 - 2, 百 * 2 + 2)
+        Assert.Equal(F.Picture1.Width, F.Picture1.Image.Width)
+        F.Close()
+    End Sub
+
+    <Fact>
     Public Sub JANのチェックデジットと描くバーの本数()
         Assert.Equal("4", バーコード作成.FUNチェックデジット("490123456789"))
         Assert.Equal("5", バーコード作成.FUNチェックデジット("200000000001"))
