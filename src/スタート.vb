@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 
 ''' <summary>
-''' 起動。データフォルダーは環境変数 BRINOTOR_DATA (無ければ GLV.初期フォルダ)、担当者は BRINOTOR_TANTO (既定 0 = 管理者)、
+''' 起動。データフォルダーは環境変数 BRINOTOR_DATA (無ければ GLV.初期フォルダ) で、画像はその ZUG に置かれる。担当者は BRINOTOR_TANTO (既定 0 = 管理者)、
 ''' 起動モードは BRINOTOR_CLIENT (既定 "店舗用"、"営業マン用" も可)。
 ''' </summary>
 Public Class スタート
@@ -20,6 +20,7 @@ Public Class スタート
         GLV.GFD1 = フォルダ
         GLV.CONS = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & GLV.GFD1 & GLV.財務ファイル名
         If Not IO.File.Exists(GLV.GFD1 & GLV.財務ファイル名) Then 財務MDB作成()
+        IO.Directory.CreateDirectory(GLV.GFD1 & "ZUG")
         Gダミー.Connection_OPEN(GLV.CONS)
         関数会計.固定勘定科目コード読込み設定()
         関数部0.分類名目読込み()

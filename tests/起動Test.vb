@@ -4,6 +4,7 @@ Public Class 起動Test
     Public Sub 起動は空のフォルダーに財務MDBを作り作業中の月度と固定科目を設定する()
         Dim フォルダ As String = 新しいデータで起動()
         Assert.True(IO.File.Exists(フォルダ & "財務.MDB"))
+        Assert.True(IO.Directory.Exists(フォルダ & "ZUG"))
         Assert.Equal("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & フォルダ & "財務.MDB", GLV.CONS)
         Assert.Equal("202612", GLV.作業中月度)
         Assert.Equal("2026/12/31", GLV.作業中日付)
