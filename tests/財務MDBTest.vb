@@ -1,3 +1,5 @@
+Imports BRINOTOR.My
+
 Public Class 財務MDBTest
 
     <Fact>
@@ -15,15 +17,15 @@ Public Class 財務MDBTest
     End Sub
 
     <Fact>
-    Public Sub JetのCREATE_TABLEの型は読み替えて日付は日付で戻る()
+    Public Sub 封筒の表はJetの型で作られ桁区切りの数と文字の日付も読める()
         新しいデータで起動()
-        関数部0.一時テーブル作成("試験表", "CREATE TABLE 試験表 ( 名 STRING(10), 数 SHORT, 大きさ Single, 日 DATE )")
-        実行("INSERT INTO 試験表 VALUES ('0012', '7', '1,234.5', ?)", "2026/1/6 9:05:03")
-        Dim T As DataTable = 表("SELECT * FROM 試験表 WHERE 日 = #2026/01/06 09:05:03#")
-        Assert.Equal("0012", T.Rows(0)("名"))
-        Assert.Equal(CShort(7), T.Rows(0)("数"))
-        Assert.Equal(1234.5F, T.Rows(0)("大きさ"))
-        Assert.Equal(#1/6/2026 9:05:03 AM#, T.Rows(0)("日"))
+        MyProject.Forms.顧客_封筒宛名位置編集.封筒_各テーブル作成()
+        実行("INSERT INTO 封筒宛名データ (封筒タイプ, [NO], コメント, POSX, POSY, サイズ, 書体, 色, 文字向き) VALUES ('長3', 0, '0012', '1,234.5', '7', 12, 'ＭＳ ゴシック', 0, '0')")
+        実行("INSERT INTO 封筒向きデータ (封筒タイプ, 封筒向き, 登録日時) VALUES ('長3', '縦置き', '2026/1/6 9:05:03')")
+        Dim T As DataTable = 表("SELECT * FROM 封筒宛名データ")
+        Assert.Equal("0012", T.Rows(0)("コメント"))
+        Assert.Equal(1234.5F, T.Rows(0)("POSX"))
+        Assert.Equal(#1/6/2026 9:05:03 AM#, 表("SELECT 登録日時 FROM 封筒向きデータ WHERE 登録日時 = #2026/01/06 09:05:03#").Rows(0)(0))
     End Sub
 
 End Class
