@@ -1,17 +1,75 @@
 Imports System.Data.OleDb
 
 ''' <summary>
+''' ラベル用紙の設定の画面に共通の部分: 番号、用紙の寸法の一覧、寸法の読み書き。設定は番号ごとに 表 の一行。
+''' 顧客_ラベル用紙設定 (ラベル設定値) と バーコードラベル用紙設定 (バーコードラベル設定値) がこれを使う。
+''' </summary>
+Public Class ラベル用紙設定の画面
+    Inherits System.Windows.Forms.Form
+
+    Protected Shared ReadOnly 寸法名() As String = {"トップマージン", "左マージン", "横間隔", "縦間隔", "ラベル高さ", "ラベル幅", "最大列数", "最大段数"}
+    Public Txt番号 As New TextBox With {.Location = New Point(60, 10), .Size = New Size(50, 20)}
+    Public Grid寸法 As New DataGridView With {.Location = New Point(10, 40), .Size = New Size(220, 230), .AllowUserToAddRows = False, .RowHeadersVisible = False}
+
+    Public Sub New()
+        Me.FormBorderStyle = FormBorderStyle.FixedDialog
+        Me.StartPosition = FormStartPosition.CenterScreen
+        Me.Controls.Add(New Label With {.Text = "番号", .Location = New Point(10, 12), .Size = New Size(45, 20)})
+        Me.Controls.AddRange(New Control() {Txt番号, Grid寸法})
+        Grid寸法.Columns.Add("項目", "項目")
+        Grid寸法.Columns.Add("値", "値 (mm)")
+        Grid寸法.Columns("項目").ReadOnly = True
+        For Each 名 As String In 寸法名
+            Grid寸法.Rows.Add(名, 0)
+        Next
+    End Sub
+
+    ''' <summary>表 の 番号 の行。無ければ Nothing。有れば寸法を一覧に入れる。</summary>
+    Protected Function 設定読込み(ByVal 表 As String, ByVal 番号 As Integer) As DataRow
+        Dim adapter As New OleDbDataAdapter("SELECT * FROM " & 表 & " WHERE [NO] = ?", GLV.CONS)
+        adapter.SelectCommand.Parameters.AddWithValue("?", 番号)
+        Dim dt As New DataTable
+        adapter.Fill(dt)
+        If dt.Rows.Count = 0 Then Return Nothing
+        For I As Integer = 0 To 寸法名.Length - 1
+            Grid寸法.Rows(I).Cells("値").Value = dt.Rows(0)(寸法名(I))
+        Next
+        Return dt.Rows(0)
+    End Function
+
+    Protected Function 寸法(ByVal 名 As String) As Single
+        Return Val(Grid寸法.Rows(Array.IndexOf(寸法名, 名)).Cells("値").Value)
+    End Function
+
+    ''' <summary>表 の 番号 の行を、寸法と 列 の 値 で書き直す。</summary>
+    Protected Sub 設定書込み(ByVal 表 As String, ByVal 番号 As Integer, ByVal 列 As List(Of String), ByVal 値 As List(Of Object))
+        列.InsertRange(0, 寸法名)
+        値.InsertRange(0, 寸法名.Select(Function(名) CObj(寸法(名))))
+        Dim OleDbConnection As New OleDbConnection(GLV.CONS)
+        OleDbConnection.Open()
+        Dim OleDbCommand As New OleDbCommand("DELETE FROM " & 表 & " WHERE [NO] = ?", OleDbConnection)
+        OleDbCommand.Parameters.AddWithValue("?", 番号)
+        OleDbCommand.ExecuteNonQuery()
+        OleDbCommand = New OleDbCommand("INSERT INTO " & 表 & " ([NO], " & String.Join(", ", 列) & ") VALUES (?" & String.Concat(Enumerable.Repeat(", ?", 列.Count)) & ")", OleDbConnection)
+        OleDbCommand.Parameters.AddWithValue("?", 番号)
+        For Each V As Object In 値
+            OleDbCommand.Parameters.AddWithValue("?", V)
+        Next
+        OleDbCommand.ExecuteNonQuery()
+        OleDbConnection.Close()
+    End Sub
+
+End Class
+
+''' <summary>
 ''' バーコードラベルの用紙の設定 (バーコードラベル設定値) の番号ごとの編集。画面の値は保存の前でも
 ''' G_画面上のデータ読込み で バーコードラベル作成_印刷 の画面確認と試し印刷 (設定用連続印刷) に渡る。
 ''' </summary>
 Public Class バーコードラベル用紙設定
-    Inherits System.Windows.Forms.Form
+    Inherits ラベル用紙設定の画面
 
-    Private Shared ReadOnly 寸法名() As String = {"トップマージン", "左マージン", "横間隔", "縦間隔", "ラベル高さ", "ラベル幅", "最大列数", "最大段数"}
     Private Shared ReadOnly 項目名() As String = {"品名", "BCord", "売価", "容量", "摘要1", "摘要2", "摘要3"}
 
-    Public Txt番号 As New TextBox With {.Location = New Point(60, 10), .Size = New Size(50, 20)}
-    Public Grid寸法 As New DataGridView With {.Location = New Point(10, 40), .Size = New Size(220, 230), .AllowUserToAddRows = False, .RowHeadersVisible = False}
     Public Grid項目 As New DataGridView With {.Location = New Point(240, 40), .Size = New Size(520, 230), .AllowUserToAddRows = False, .RowHeadersVisible = False}
     Public WithEvents Com画面確認 As New Button With {.Location = New Point(240, 280), .Size = New Size(120, 30), .Text = "画面で確認"}
     Public WithEvents Com試し印刷 As New Button With {.Location = New Point(370, 280), .Size = New Size(120, 30), .Text = "試し印刷"}
@@ -21,18 +79,9 @@ Public Class バーコードラベル用紙設定
     Public Sub New()
         Me.Name = "バーコードラベル用紙設定"
         Me.Text = "バーコードラベル用紙設定"
-        Me.StartPosition = FormStartPosition.CenterScreen
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.ClientSize = New Size(770, 320)
-        Me.Controls.Add(New Label With {.Text = "番号", .Location = New Point(10, 12), .Size = New Size(45, 20)})
-        Me.Controls.AddRange(New Control() {Txt番号, Grid寸法, Grid項目, Com画面確認, Com試し印刷, Com保存, Comキャンセル})
+        Me.Controls.AddRange(New Control() {Grid項目, Com画面確認, Com試し印刷, Com保存, Comキャンセル})
         Me.CancelButton = Comキャンセル
-        Grid寸法.Columns.Add("項目", "項目")
-        Grid寸法.Columns.Add("値", "値 (mm)")
-        Grid寸法.Columns("項目").ReadOnly = True
-        For Each 名 As String In 寸法名
-            Grid寸法.Rows.Add(名, 0)
-        Next
         For Each 列 As String In {"項目", "X", "Y", "FS", "FN", "FC", "有無"}
             Grid項目.Columns.Add(列, 列)
         Next
@@ -54,15 +103,8 @@ Public Class バーコードラベル用紙設定
     End Function
 
     Private Sub 読込み(ByVal 番号 As Integer)
-        Dim adapter As New OleDbDataAdapter("SELECT * FROM バーコードラベル設定値 WHERE [NO] = ?", GLV.CONS)
-        adapter.SelectCommand.Parameters.AddWithValue("?", 番号)
-        Dim dt As New DataTable
-        adapter.Fill(dt)
-        If dt.Rows.Count = 0 Then Exit Sub
-        Dim R As DataRow = dt.Rows(0)
-        For I As Integer = 0 To 寸法名.Length - 1
-            Grid寸法.Rows(I).Cells("値").Value = R(寸法名(I))
-        Next
+        Dim R As DataRow = 設定読込み("バーコードラベル設定値", 番号)
+        If R Is Nothing Then Exit Sub
         For I As Integer = 0 To 項目名.Length - 1
             For Each 列 As String In {"X", "Y", "FS", "FN", "FC"}
                 Grid項目.Rows(I).Cells(列).Value = R(項目名(I) & 列)
@@ -70,10 +112,6 @@ Public Class バーコードラベル用紙設定
             If 項目名(I) Like "摘要#" Then Grid項目.Rows(I).Cells("有無").Value = R(項目名(I) & "有無")
         Next
     End Sub
-
-    Private Function 寸法(ByVal 名 As String) As Single
-        Return Val(Grid寸法.Rows(Array.IndexOf(寸法名, 名)).Cells("値").Value)
-    End Function
 
     Private Function 項目(ByVal 名 As String, ByVal 列 As String) As Object
         Dim V As Object = Grid項目.Rows(Array.IndexOf(項目名, 名)).Cells(列).Value
@@ -116,8 +154,8 @@ Public Class バーコードラベル用紙設定
             MsgBox("番号、列数、段数、ラベルの幅と高さを 入れて下さい", MsgBoxStyle.Exclamation)
             Exit Sub
         End If
-        Dim 列 As New List(Of String)(寸法名)
-        Dim 値 As New List(Of Object)(寸法名.Select(Function(名) CObj(寸法(名))))
+        Dim 列 As New List(Of String)
+        Dim 値 As New List(Of Object)
         For Each 名 As String In 項目名
             For Each 欄 As String In {"X", "Y", "FS", "FN", "FC"}
                 列.Add(名 & 欄)
@@ -128,18 +166,7 @@ Public Class バーコードラベル用紙設定
                 値.Add(If(項目(名, "有無") = 0, 0, 1))
             End If
         Next
-        Dim OleDbConnection As New OleDbConnection(GLV.CONS)
-        OleDbConnection.Open()
-        Dim OleDbCommand As New OleDbCommand("DELETE FROM バーコードラベル設定値 WHERE [NO] = ?", OleDbConnection)
-        OleDbCommand.Parameters.AddWithValue("?", 番号)
-        OleDbCommand.ExecuteNonQuery()
-        OleDbCommand = New OleDbCommand("INSERT INTO バーコードラベル設定値 ([NO], " & String.Join(", ", 列) & ") VALUES (?" & String.Concat(Enumerable.Repeat(", ?", 列.Count)) & ")", OleDbConnection)
-        OleDbCommand.Parameters.AddWithValue("?", 番号)
-        For Each V As Object In 値
-            OleDbCommand.Parameters.AddWithValue("?", V)
-        Next
-        OleDbCommand.ExecuteNonQuery()
-        OleDbConnection.Close()
+        設定書込み("バーコードラベル設定値", 番号, 列, 値)
         Me.DialogResult = DialogResult.OK
     End Sub
 

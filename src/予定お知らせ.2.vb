@@ -37,14 +37,18 @@ Partial Friend Class 予定お知らせ
 		Dim 行 As New List(Of String())
 		Dim SQL分 As String
 		If 明後日予定FLAG_B <> "印刷完了" Then
-			SQL分 = "SELECT * FROM 予定_日常 WHERE 年月日 > #" & Today & "# AND 年月日 <= #" & Today.AddDays(3) & "#"
-			If GLV.CLIENT = "営業マン用" Then SQL分 = SQL分 & " AND 担当者 ='" & GLV.担当者NO & "'"
-			For Each R As DataRow In 予定読込み(SQL分 & " ORDER BY 年月日,開始時刻 ").Rows
+			Dim 値 As New List(Of Object) From {Today, Today.AddDays(3)}
+			SQL分 = "SELECT * FROM 予定_日常 WHERE 年月日 > ? AND 年月日 <= ?"
+			If GLV.CLIENT = "営業マン用" Then
+				SQL分 = SQL分 & " AND 担当者 = ?"
+				値.Add(CStr(GLV.担当者NO))
+			End If
+			For Each R As DataRow In 予定読込み(SQL分 & " ORDER BY 年月日,開始時刻 ", 値.ToArray()).Rows
 				行.Add(New String() {Strings.Right(CStr(R.Item("年月日")), 5), If(IsDBNull(R.Item("用件内訳")), "", R.Item("用件内訳")), "日常"})
 			Next
 		End If
-		SQL分 = "SELECT * FROM 予定_毎月 WHERE 日 = '" & Format(Today.AddDays(1).Day, "00") & "' OR 日 = '" & Format(Today.AddDays(2).Day, "00") & "' OR 日 = '" & Format(Today.AddDays(3).Day, "00") & "'"
-		For Each R As DataRow In 予定読込み(SQL分).Rows
+		SQL分 = "SELECT * FROM 予定_毎月 WHERE 日 = ? OR 日 = ? OR 日 = ?"
+		For Each R As DataRow In 予定読込み(SQL分, Format(Today.AddDays(1).Day, "00"), Format(Today.AddDays(2).Day, "00"), Format(Today.AddDays(3).Day, "00")).Rows
 			行.Add(New String() {R.Item("日"), If(IsDBNull(R.Item("用件内訳")), "", R.Item("用件内訳")), "毎月"})
 		Next
 		For PROGRESS0 As Integer = I_開始行 To 行.Count - 1
@@ -67,8 +71,11 @@ Partial Friend Class 予定お知らせ
 		I_開始行 = 0
 	End Sub
 
-	Private Shared Function 予定読込み(ByVal SQL分 As String) As DataTable
+	Private Shared Function 予定読込み(ByVal SQL分 As String, ByVal ParamArray 値() As Object) As DataTable
 		Dim DB_アダプタ As New System.Data.OleDb.OleDbDataAdapter(SQL分, GLV.CONS)
+		For Each V As Object In 値
+			DB_アダプタ.SelectCommand.Parameters.AddWithValue("?", V)
+		Next
 		Dim DB_テーブル As New DataTable
 		DB_アダプタ.Fill(DB_テーブル)
 		Return DB_テーブル

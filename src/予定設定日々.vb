@@ -44,9 +44,9 @@ Public Class 予定設定日々
         Return Format(Val(時), "00") & ":" & Format(Val(分), "00")
     End Function
 
-    ''' <summary>使われていない 8 桁の予定ID (最大 + 1)。</summary>
-    Public Shared Function FUN新規予定ID() As String
-        Dim adapter As New OleDbDataAdapter("SELECT MAX(予定ID) AS 最大ID FROM 予定_日常", GLV.CONS)
+    ''' <summary>表 (予定_日常 又は 予定_毎月) で使われていない 8 桁の予定ID (最大 + 1)。</summary>
+    Public Shared Function FUN新規予定ID(Optional ByVal 表 As String = "予定_日常") As String
+        Dim adapter As New OleDbDataAdapter("SELECT MAX(予定ID) AS 最大ID FROM " & 表, GLV.CONS)
         Dim dt As New DataTable
         adapter.Fill(dt)
         Dim N As Double = If(IsDBNull(dt.Rows(0).Item("最大ID")), 0, Val(dt.Rows(0).Item("最大ID")))

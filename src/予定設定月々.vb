@@ -66,10 +66,7 @@ Public Class 予定設定月々
         OleDbConnection.Open()
         Dim sql As String
         If 予定ID = "" Then
-            Dim adapter As New OleDbDataAdapter("SELECT MAX(予定ID) AS 最大ID FROM 予定_毎月", OleDbConnection)
-            Dim dt As New DataTable
-            adapter.Fill(dt)
-            予定ID = Strings.Right("00000000" & (If(IsDBNull(dt.Rows(0).Item("最大ID")), 0, Val(dt.Rows(0).Item("最大ID"))) + 1), 8)
+            予定ID = 予定設定日々.FUN新規予定ID("予定_毎月")
             sql = "INSERT INTO 予定_毎月 (日, 開始時刻, 担当者, 相手先, 用件内訳, 予定ID) VALUES (?, ?, ?, ?, ?, ?)"
         Else
             sql = "UPDATE 予定_毎月 SET 日 = ?, 開始時刻 = ?, 担当者 = ?, 相手先 = ?, 用件内訳 = ? WHERE 予定ID = ?"

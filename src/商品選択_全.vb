@@ -30,24 +30,22 @@ Public Class 商品選択_全
         Dim sql As String = "SELECT * FROM (SELECT MT_商品.商品ID, MT_商品.品名, MT_商品.かな名, MT_商品.分類1ID, MT_商品.仕入単価, MT_商品.売り価格, " &
             "IIF(SUM(商品出納帳.数量) IS NULL, 0, SUM(商品出納帳.数量)) AS 数量, MT_商品.備考 FROM MT_商品 LEFT JOIN 商品出納帳 ON MT_商品.商品ID = 商品出納帳.商品ID " &
             "GROUP BY MT_商品.商品ID, MT_商品.品名, MT_商品.かな名, MT_商品.分類1ID, MT_商品.仕入単価, MT_商品.売り価格, MT_商品.備考) AS 商品一覧"
-        Dim adapter As New OleDbDataAdapter(sql, GLV.CONS)
+        Dim 値 As Object = Nothing
         If 抽出フィールド <> "" AndAlso 検索文字列 <> "" Then
             Select Case 抽出フィールド
                 Case "仕入単価", "売り価格", "数量"
                     sql &= " WHERE " & 抽出フィールド & " = ?"
-                    adapter = New OleDbDataAdapter(sql, GLV.CONS)
-                    adapter.SelectCommand.Parameters.Add("?", OleDbType.Double).Value = Val(検索文字列)
+                    値 = Val(検索文字列)
                 Case "分類1ID"
                     sql &= " WHERE 分類1ID = ?"
-                    adapter = New OleDbDataAdapter(sql, GLV.CONS)
-                    adapter.SelectCommand.Parameters.AddWithValue("?", 検索文字列)
+                    値 = 検索文字列
                 Case Else
                     sql &= " WHERE " & 抽出フィールド & " LIKE ?"
-                    adapter = New OleDbDataAdapter(sql, GLV.CONS)
-                    adapter.SelectCommand.Parameters.AddWithValue("?", 検索文字列 & "%")
+                    値 = 検索文字列 & "%"
             End Select
         End If
-        adapter.SelectCommand.CommandText &= " ORDER BY 商品ID"
+        Dim adapter As New OleDbDataAdapter(sql & " ORDER BY 商品ID", GLV.CONS)
+        If 値 IsNot Nothing Then adapter.SelectCommand.Parameters.AddWithValue("?", 値)
         Dim dt As New DataTable
         adapter.Fill(dt)
         DataGridView1.DataSource = dt

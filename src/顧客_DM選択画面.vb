@@ -3,11 +3,8 @@ Imports System.Drawing.Printing
 
 ''' <summary>宛名ラベルの用紙の設定 (ラベル設定値) の番号ごとの編集。使うと決めた番号は 宛名ラベル規定値 に残る。</summary>
 Public Class 顧客_ラベル用紙設定
-    Inherits System.Windows.Forms.Form
+    Inherits ラベル用紙設定の画面
 
-    Private Shared ReadOnly 寸法名() As String = {"トップマージン", "左マージン", "横間隔", "縦間隔", "ラベル高さ", "ラベル幅", "最大列数", "最大段数"}
-    Public Txt番号 As New TextBox With {.Location = New Point(60, 10), .Size = New Size(50, 20)}
-    Public Grid寸法 As New DataGridView With {.Location = New Point(10, 40), .Size = New Size(260, 230), .AllowUserToAddRows = False, .RowHeadersVisible = False}
     Public WithEvents Comテスト As New Button With {.Location = New Point(10, 280), .Size = New Size(80, 30), .Text = "画面で確認"}
     Public WithEvents Com保存 As New Button With {.Location = New Point(95, 280), .Size = New Size(90, 30), .Text = "保存して使う"}
     Public Comキャンセル As New Button With {.Location = New Point(190, 280), .Size = New Size(80, 30), .Text = "キャンセル", .DialogResult = DialogResult.Cancel}
@@ -16,18 +13,10 @@ Public Class 顧客_ラベル用紙設定
     Public Sub New()
         Me.Name = "顧客_ラベル用紙設定"
         Me.Text = "宛名ラベル用紙設定"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterScreen
         Me.ClientSize = New Size(280, 320)
-        Me.Controls.Add(New Label With {.Text = "番号", .Location = New Point(10, 12), .Size = New Size(45, 20)})
-        Me.Controls.AddRange(New Control() {Txt番号, Grid寸法, Comテスト, Com保存, Comキャンセル})
+        Grid寸法.Width = 260
+        Me.Controls.AddRange(New Control() {Comテスト, Com保存, Comキャンセル})
         Me.CancelButton = Comキャンセル
-        Grid寸法.Columns.Add("項目", "項目")
-        Grid寸法.Columns.Add("値", "値 (mm)")
-        Grid寸法.Columns("項目").ReadOnly = True
-        For Each 名 As String In 寸法名
-            Grid寸法.Rows.Add(名, 0)
-        Next
         AddHandler Txt番号.Leave, Sub() 読込み(Txt番号.Text)
     End Sub
 
@@ -43,19 +32,8 @@ Public Class 顧客_ラベル用紙設定
     End Function
 
     Private Sub 読込み(ByVal 番号 As String)
-        Dim adapter As New OleDbDataAdapter("SELECT * FROM ラベル設定値 WHERE [NO] = ?", GLV.CONS)
-        adapter.SelectCommand.Parameters.AddWithValue("?", Val(番号))
-        Dim dt As New DataTable
-        adapter.Fill(dt)
-        If dt.Rows.Count = 0 Then Exit Sub
-        For I As Integer = 0 To 寸法名.Length - 1
-            Grid寸法.Rows(I).Cells("値").Value = dt.Rows(0)(寸法名(I))
-        Next
+        設定読込み("ラベル設定値", Val(番号))
     End Sub
-
-    Private Function 寸法(ByVal 名 As String) As Single
-        Return Val(Grid寸法.Rows(Array.IndexOf(寸法名, 名)).Cells("値").Value)
-    End Function
 
     ''' <summary>画面に入っている (まだ保存していない) 値を呼び手の変数へ写す。</summary>
     Public Sub 画面上のデータ読込み(ByVal 番号 As String, ByRef 最大列数 As Short, ByRef 最大段数 As Short, ByRef ラベルTOP As Single, ByRef ラベルLEFT As Single, ByRef 横間隔 As Single, ByRef 縦間隔 As Single, ByRef ラベル高さ As Single, ByRef ラベル幅 As Single)
@@ -77,18 +55,7 @@ Public Class 顧客_ラベル用紙設定
 
     Private Sub Com保存_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Com保存.Click
         If Not 点検() Then Exit Sub
-        Dim OleDbConnection As New OleDbConnection(GLV.CONS)
-        OleDbConnection.Open()
-        Dim OleDbCommand As New OleDbCommand("DELETE FROM ラベル設定値 WHERE [NO] = ?", OleDbConnection)
-        OleDbCommand.Parameters.AddWithValue("?", Val(Txt番号.Text))
-        OleDbCommand.ExecuteNonQuery()
-        OleDbCommand = New OleDbCommand("INSERT INTO ラベル設定値 ([NO], " & String.Join(", ", 寸法名) & ") VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)", OleDbConnection)
-        OleDbCommand.Parameters.AddWithValue("?", Val(Txt番号.Text))
-        For Each 名 As String In 寸法名
-            OleDbCommand.Parameters.AddWithValue("?", 寸法(名))
-        Next
-        OleDbCommand.ExecuteNonQuery()
-        OleDbConnection.Close()
+        設定書込み("ラベル設定値", Val(Txt番号.Text), New List(Of String), New List(Of Object))
         各種設定値.各種設定値_書き替え("宛名ラベル規定値", Trim(Txt番号.Text))
         Me.DialogResult = DialogResult.OK
     End Sub
@@ -124,7 +91,7 @@ Public Class 顧客_抽出済み名簿名の変更
             Txt新名.Text = 旧名
             Do While Me.ShowDialog(呼出元) = DialogResult.OK
                 Dim 新名 As String = Trim(Txt新名.Text)
-                If Not System.Text.RegularExpressions.Regex.IsMatch(新名, "^[^\x00-\x40\x5B-\x5E\x60\x7B-\x7F\s　][^\x00-\x2F\x3A-\x40\x5B-\x5E\x60\x7B-\x7F\s　]*$") OrElse 新名 = 旧名 Then
+                If Not System.Text.RegularExpressions.Regex.IsMatch(新名, 顧客抽出SUB.リスト名の形) OrElse 新名 = 旧名 Then
                     MsgBox("リスト名は 記号や空白の無い 新しい名前にして下さい", MsgBoxStyle.Exclamation)
                     Continue Do
                 End If

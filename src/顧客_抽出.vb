@@ -27,7 +27,7 @@ Public Class 顧客_抽出
 
     Private Sub Com抽出_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Com抽出.Click
         Dim 名 As String = Trim(Txtリスト名.Text)
-        If Not System.Text.RegularExpressions.Regex.IsMatch(名, "^[^\x00-\x40\x5B-\x5E\x60\x7B-\x7F\s　][^\x00-\x2F\x3A-\x40\x5B-\x5E\x60\x7B-\x7F\s　]*$") Then
+        If Not System.Text.RegularExpressions.Regex.IsMatch(名, 顧客抽出SUB.リスト名の形) Then
             MsgBox("リスト名は 記号や空白の無い 名前にして下さい", MsgBoxStyle.Exclamation)
             Exit Sub
         End If

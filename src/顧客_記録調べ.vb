@@ -32,10 +32,13 @@ Public Class 顧客_記録調べ
             "MT_分類1.分類1名, " & 記録 & ".品名, " & 記録 & ".購入年月日, " & 記録 & ".入出庫数, " & 記録 & ".購入価格, MT_分類2.分類2名, " & 記録 & ".メモ, " &
             "MT_顧客台帳.訪問順, MT_顧客台帳.顧客かな名 FROM ((MT_顧客台帳 LEFT JOIN " & 記録 & " ON MT_顧客台帳.顧客ID = " & 記録 & ".顧客ID) " &
             "LEFT JOIN MT_分類1 ON " & 記録 & ".分類1ID = MT_分類1.分類1ID) LEFT JOIN MT_分類2 ON " & 記録 & ".分類2ID = MT_分類2.分類2ID"
-        If GLV.CLIENT = "営業マン用" Then sql &= " WHERE MT_顧客台帳.担当ID = '" & GLV.担当者NO & "'"
         Dim OleDbConnection As New OleDbConnection(GLV.CONS)
         OleDbConnection.Open()
         Dim OleDbCommand As New OleDbCommand(sql, OleDbConnection)
+        If GLV.CLIENT = "営業マン用" Then
+            OleDbCommand.CommandText &= " WHERE MT_顧客台帳.担当ID = ?"
+            OleDbCommand.Parameters.AddWithValue("@担当ID", CStr(GLV.担当者NO))
+        End If
         OleDbCommand.ExecuteNonQuery()
         OleDbConnection.Close()
         Dim adapter As New OleDbDataAdapter("SELECT * FROM TEMP_抽出済みデータ ORDER BY " & If(Option訪問順.Checked, "訪問順", "顧客かな名") & ", 購入年月日", GLV.CONS)

@@ -7,6 +7,8 @@ Imports System.Data.OleDb
 Public Class 顧客抽出SUB
 
     Public Shared ReadOnly 抽出データのタイプ() As String = {"顧客基本", "買上累計", "購入記録", "保有記録", "クレジット", "顧客家族"}
+    ''' <summary>リスト名 (表の名前になる) の形: 記号・空白が無く、数字で始まらない。</summary>
+    Public Const リスト名の形 As String = "^[^\x00-\x40\x5B-\x5E\x60\x7B-\x7F\s　][^\x00-\x2F\x3A-\x40\x5B-\x5E\x60\x7B-\x7F\s　]*$"
 
     Public Shared Sub Comb抽出済へ抽出済みリスト設定(ByVal C As ComboBox)
         C.Items.Clear()
