@@ -711,6 +711,7 @@ ErrorHandler:
         Dim pd As System.Drawing.Printing.PrintDocument
         pd = New System.Drawing.Printing.PrintDocument
         AddHandler pd.PrintPage, AddressOf エラー_PrintPage
+        pd.PrintController = New 印刷FORM.印刷制御
         pd.Print()
         pd.Dispose()
     End Sub

@@ -21,6 +21,7 @@ Partial Friend Class バーコードラベル作成_印刷
 
         If E.Button = Windows.Forms.MouseButtons.Left Then
             '印刷実行
+            PDMM.PrintController = New 印刷FORM.印刷制御
             PDMM.Print()
         Else
             '印刷プレビュー
@@ -56,7 +57,7 @@ Partial Friend Class バーコードラベル作成_印刷
     'イベント(コード)
     Private Sub PDMM_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         e.Graphics.Clear(Color.White)     '背景を白色で塗りつぶす
-        e.Graphics.ResetTransform()    '図形を拡大して表示する
+        印刷FORM.座標を戻す(e.Graphics)    '図形を拡大して表示する
         e.Graphics.ScaleTransform(1.05F, 1.05F)
         If 印刷MODE = "テスト" Then
             バーコードラベル_連続印刷_通常(e, "印刷", "枠有")

@@ -310,7 +310,7 @@ Partial Public Class 顧客_DM印刷
 
     Public Sub 印刷連続で(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        e.Graphics.ResetTransform() '座標の原点を初期化
+        印刷FORM.座標を戻す(e.Graphics) '座標の原点を初期化
 
         If Optラベル.Checked = True Then
             宛名ラベル_連続印刷("印刷", e, "枠無")
@@ -342,7 +342,7 @@ Partial Public Class 顧客_DM印刷
 
     Public Sub 印刷一頁分(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        e.Graphics.ResetTransform()
+        印刷FORM.座標を戻す(e.Graphics)
 
         If Optラベル.Checked = True Then
 
@@ -373,7 +373,7 @@ Partial Public Class 顧客_DM印刷
     End Sub
 
     Public Sub 両面印刷_表宛名_裏文面(ByVal sender As Object, ByVal EMM As System.Drawing.Printing.PrintPageEventArgs)
-        EMM.Graphics.ResetTransform()
+        印刷FORM.座標を戻す(EMM.Graphics)
         Dim 区分MODE As String = "印刷"
         Dim ENO As Integer
         Dim 位置NO As Integer

@@ -239,7 +239,7 @@ Partial Public Class 顧客_DM印刷
         If PLM = "印刷" Then
             EMM.Graphics.Clear(Color.White)
             ' Starts from an identity transform before the page offset and scale are applied.
-            EMM.Graphics.ResetTransform()
+            印刷FORM.座標を戻す(EMM.Graphics)
             EMM.Graphics.TranslateTransform(-22, -20)
             EMM.Graphics.ScaleTransform(1.49, 1.49)
         ElseIf PLM = "画面" Then

@@ -63,7 +63,7 @@ Partial Public Class 帳簿_消費税額集計
         Dim 字 As New Font("ＭＳ ゴシック", 9)
         Dim 左 As Single = EMM.MarginBounds.Left
         Dim 上 As Single = EMM.MarginBounds.Top
-        Dim 行高 As Single = 字.GetHeight(G) + 4
+        Dim 行高 As Single = 字.GetHeight(100) + 4
         G.DrawString(Lbl表名.Text & "   " & Combo開始年月.Text & " ～ " & Combo終了年月.Text, New Font("ＭＳ ゴシック", 12), Brushes.Black, 左, 上 - 40)
         G.DrawString("頁 " & 頁, 字, Brushes.Black, EMM.MarginBounds.Right - 120, 上 - 40)
         Dim 幅(列一覧.Count - 1) As Single

@@ -10,7 +10,7 @@ Public Class 縦書き印字SUB
         If PLM <> "画面" Then G = EMM.Graphics
         If 文字列 Is Nothing Then Exit Sub
         If オール全角 Then 文字列 = StrConv(文字列, VbStrConv.Wide)
-        Dim 升 As Single = F.GetHeight(G)
+        Dim 升 As Single = If(PLM = "画面", F.GetHeight(G), F.GetHeight(100))
         Dim 幅 As Single = G.MeasureString("国", F).Width
         Dim 位置 As Single = Y
         For Each C As Char In 文字列

@@ -23,7 +23,7 @@ Partial Public Class 顧客_DM印刷
         ラベルに対応フォント設定(縮小率, 高さ, 住所FNS, 氏名FNS)
         Dim 住所字 As New Font(フォント, 住所FNS)
         住所の分割編集(Trim(住所), 住所1, 住所2, 住所3, 縮小率, 住所字)
-        Dim 行 As Single = 住所字.GetHeight(G)
+        Dim 行 As Single = If(PLM = "画面", 住所字.GetHeight(G), 住所字.GetHeight(100))
         G.DrawString("〒" & 郵便, 住所字, Brushes.Black, X + 8, Y + 6)
         Dim YY As Single = Y + 6 + 行
         For Each L As String In {住所1, 住所2, 住所3}

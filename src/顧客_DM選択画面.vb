@@ -232,7 +232,7 @@ Public Class 顧客リスト印刷
     Private Sub 頁印刷(ByVal sender As Object, ByVal EMM As PrintPageEventArgs)
         Dim G As Graphics = EMM.Graphics
         Dim 字 As New Font("ＭＳ ゴシック", 8)
-        Dim 行高 As Single = 字.GetHeight(G) + 4
+        Dim 行高 As Single = 字.GetHeight(100) + 4
         Dim 縮尺 As Single = 0.9F
         頁 += 1
         G.DrawString(題 & "   " & 頁 & " 頁", New Font("ＭＳ ゴシック", 11), Brushes.Black, EMM.MarginBounds.Left, EMM.MarginBounds.Top - 30)

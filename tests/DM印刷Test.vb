@@ -232,4 +232,21 @@ Public Class DM印刷Test
         F.Close()
     End Sub
 
+    <Fact>
+    Public Sub 氏名の一覧は頁の下の名前まで紙に刷る()
+        新しいデータで起動()
+        顧客を入れる(45)
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        マウス押す(F.OPT氏名のみ, MouseButtons.Left)
+        Dim 前 As String() = 印刷済みPDF()
+        モーダル操作(答える(DialogResult.Yes))
+        マウス押す(F.Com表示頁印刷, MouseButtons.Left)
+        Dim 頁数 As Integer
+        Dim 文字 As String = 印刷を待つ(前, 頁数)
+        Assert.Contains("顧客１ 太郎", 文字)
+        Assert.Contains("顧客４５ 太郎", 文字)
+        F.Close()
+    End Sub
+
 End Class
