@@ -22,7 +22,7 @@ Public Class MDI親
         mnu毎日のデーター入力.DropDownItems.Add("仕訳簡単入力(&N)", Nothing, Sub() 仕訳簡単入力.入力())
         mnu毎日のデーター入力.DropDownItems.Add("仕訳簡単入力の編集(&E)", Nothing, Sub() 仕訳簡単入力.編集())
         mnu毎日のデーター入力.DropDownItems.Add("仕訳データーの修正(&S)", Nothing, Sub() 開く(仕訳データー修正))
-        mnu帳簿.DropDownItems.Add("消費税額集計(&Z)", Nothing, Sub() 帳簿_消費税額集計.Show())
+        mnu帳簿.DropDownItems.Add("消費税額集計(&Z)", Nothing, Sub() 開く(帳簿_消費税額集計))
         mnu顧客.DropDownItems.Add("顧客リストの抽出(&C)", Nothing, Sub() 開く(顧客_抽出))
         mnu顧客.DropDownItems.Add("DM・宛名の印刷(&D)", Nothing, Sub() 顧客_DM印刷.Show())
         mnu顧客.DropDownItems.Add("購入記録調べ(&K)", Nothing, Sub() 開く(顧客_購入記録調べ))

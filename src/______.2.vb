@@ -367,22 +367,22 @@ Friend Class 仕訳簡単入力
         Dim fn As Font = New Font("ＭＳ ゴシック", 11, FontStyle.Regular)
         Dim PO As Point
 
-        PO = New Point(1, 0 * sa)
+        PO = New Point(0 * sa, 1)
         g.DrawString("登録番号", fn, Brushes.Black, PO)
 
-        PO = New Point(1, 10 * sa)
+        PO = New Point(10 * sa, 1)
         g.DrawString("摘  要  文", fn, Brushes.Black, PO)
 
-        PO = New Point(1, 48 * sa)
+        PO = New Point(48 * sa, 1)
         g.DrawString("借方科目", fn, Brushes.Black, PO)
 
-        PO = New Point(1, 61 * sa)
+        PO = New Point(61 * sa, 1)
         g.DrawString("借方金額", fn, Brushes.Black, PO)
 
-        PO = New Point(1, 78 * sa)
+        PO = New Point(78 * sa, 1)
         g.DrawString("貸方科目", fn, Brushes.Black, PO)
 
-        PO = New Point(1, 90 * sa)
+        PO = New Point(90 * sa, 1)
         g.DrawString("貸方金額", fn, Brushes.Black, PO)
 
         Call 該当番号抽出()
@@ -1248,16 +1248,21 @@ Friend Class 仕訳簡単入力
         DCNT = New OleDb.OleDbConnection(GLV.CONS)
         DCNT.Open()
 
+        '動かす行は 登録番号 で見つける (摘要文 は同じものが有る): 他の行をずらす間 -1 に置く
+        DCMD = New OleDb.OleDbCommand("UPDATE 簡単入力用仕訳データ Set 登録番号 = -1 Where 登録番号 = ?", DCNT)
+        DCMD.Parameters.AddWithValue("登録番号", 旧番)
+        DCMD.ExecuteNonQuery()
+
         If 新番 > 旧番 Then
 
             SELT = "UPDATE 簡単入力用仕訳データ Set 登録番号 = 登録番号 - " & 1 & " Where 登録番号 <= " & 新番 & " and 登録番号 >= " & 旧番
             DCMD = New OleDb.OleDbCommand(SELT, DCNT)
             DCMD.ExecuteNonQuery()
 
-            SELT = "UPDATE 簡単入力用仕訳データ Set 登録番号 = " & 新番 & " Where 摘要文 = ?"
+            SELT = "UPDATE 簡単入力用仕訳データ Set 登録番号 = " & 新番 & " Where 登録番号 = ?"
 
             DCMD = New OleDb.OleDbCommand(SELT, DCNT)
-            DCMD.Parameters.AddWithValue("摘要文", 摘要文1)
+            DCMD.Parameters.AddWithValue("登録番号", -1)
             DCMD.ExecuteNonQuery()
 
         Else
@@ -1266,10 +1271,10 @@ Friend Class 仕訳簡単入力
             DCMD = New OleDb.OleDbCommand(SELT, DCNT)
             DCMD.ExecuteNonQuery()
 
-            SELT = "UPDATE 簡単入力用仕訳データ Set 登録番号 = " & 新番 & " Where 摘要文 = ?"
+            SELT = "UPDATE 簡単入力用仕訳データ Set 登録番号 = " & 新番 & " Where 登録番号 = ?"
 
             DCMD = New OleDb.OleDbCommand(SELT, DCNT)
-            DCMD.Parameters.AddWithValue("摘要文", 摘要文1)
+            DCMD.Parameters.AddWithValue("登録番号", -1)
             DCMD.ExecuteNonQuery()
 
         End If

@@ -354,6 +354,11 @@ Public Class 帳簿_消費税額集計
         DataGridView1.Rows(ER).DefaultCellStyle.BackColor = Color.LemonChiffon
     End Sub
 
+    Private Sub DataGridView1_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.ColumnHeaderMouseClick
+        'Mono の DataGridView は 見出しでは CellMouseDown を起こさないので、ここで列を選ぶ
+        DataGridView1_CellMouseDown(sender, e)
+    End Sub
+
     Private Sub DataGridView1_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDown
         Dim 行 As Short
         Dim MEM As String = ""

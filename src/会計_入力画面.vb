@@ -89,7 +89,7 @@ Public Class 会計_入力画面
             If Trim(FB(I)) = "" Then
                 R.SetValues("", "", "", "")
             Else
-                R.SetValues(If(LR(I) = 1, "借方", "貸方"), FB(I), Trim(関数部0.fun科目名(FB(I))), FKIN(I))
+                R.SetValues(If(LR(I) = 1, "借方", "貸方"), FB(I), Trim(関数部0.fun科目名(FB(I))), CStr(FKIN(I)))
             End If
         Next
         Dim 基準 As Short = If(主処理 = "売上", -1, 1)
@@ -97,7 +97,7 @@ Public Class 会計_入力画面
             If 入出庫数(I) = 0 Then
                 Grid商品.Rows(I).SetValues("", "", "", "", "", "", "", "")
             Else
-                Grid商品.Rows(I).SetValues(G_商品ID(I), 商品名(G_商品ID(I)), 入出庫数(I) * 基準, 品売価(I), 品税込売価(I), 課税率(I), Trim(商品メモ(I)), Trim(請求書用品名(I)))
+                Grid商品.Rows(I).SetValues(G_商品ID(I), 商品名(G_商品ID(I)), CStr(入出庫数(I) * 基準), CStr(品売価(I)), CStr(品税込売価(I)), CStr(課税率(I)), Trim(商品メモ(I)), Trim(請求書用品名(I)))
             End If
         Next
         Grid商品.Visible = (主処理 = "売上" Or 主処理 = "仕入" Or 主処理 = "在庫調整")
@@ -233,6 +233,15 @@ Public Class 会計_入力画面
         Dim 仕客ID As String = Trim(Txt相手先.Text)
         Dim TMEMO As String = If(Trim(Txt掛摘要文.Text) = "", " ", Txt掛摘要文.Text)
         Dim FMEMO As String = If(Trim(Txt摘要文.Text) = "", " ", Txt摘要文.Text)
+        If L主処理 = "売上" Then
+            '原価割振り処理 は売上の行を 0, 2, 4 の枠に置き、その原価を次の枠にも写すので、売上 (41xx) の行をそこへ、他の行を 6 から後へ
+            Dim 売上枠 As New Queue(Of Integer)({0, 2, 4}), 他の枠 As New Queue(Of Integer)(Enumerable.Range(6, 18).Concat({1, 3, 5}))
+            Dim 順() As Integer = Enumerable.Repeat(-1, 24).ToArray()
+            For I As Integer = 0 To 23
+                If FB(I) <> "" Then 順(If(FB(I).StartsWith("41") AndAlso 売上枠.Count > 0, 売上枠, 他の枠).Dequeue()) = I
+            Next
+            並べ替え(FB, 順) : 並べ替え(FBT, 順) : 並べ替え(LR, 順) : 並べ替え(FKIN, 順) : 並べ替え(税対応科目ID, 順)
+        End If
         仕訳データー書込.仕訳帳テーブルへ書込み(仕訳NO, L主処理, FMEMO, Trim(Txt伝票番号.Text), 設定月度, 今年月日, FB, FBT, LR, FKIN, 税対応科目ID, Val(Txt担当者.Text), Val(Txt部門.Text), 原価合計)
         If Array.IndexOf(FB, GLV.CD売掛金ーー) >= 0 Then 仕訳データー書込.売掛帳へ書込み(仕客ID, 仕訳NO, TMEMO, 設定月度, If(G_商品ID(0), ""))
         If Array.IndexOf(FB, GLV.CD買掛金ーー) >= 0 Then 仕訳データー書込.買掛帳へ書込み(仕客ID, 仕訳NO, TMEMO, 設定月度, If(G_商品ID(0), ""))
@@ -254,6 +263,14 @@ Public Class 会計_入力画面
         Return True
     End Function
 
+    ''' <summary>A(J) を 元の A(順(J)) に。順(J) が -1 の枠は空ける。</summary>
+    Private Shared Sub 並べ替え(Of T)(ByVal A() As T, ByVal 順() As Integer)
+        Dim 元() As T = CType(A.Clone(), T())
+        For J As Integer = 0 To A.Length - 1
+            A(J) = If(順(J) < 0, Nothing, 元(順(J)))
+        Next
+    End Sub
+
     Private Sub Com削除_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Com削除.Click
         If MsgBox("仕訳番号 [ " & 仕訳ID & " ] を 削除します", MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation) <> MsgBoxResult.Ok Then Exit Sub
         仕訳データー修正SUB.伝票削除実行(仕訳ID)
@@ -266,7 +283,7 @@ Public Class 会計_入力画面
     End Sub
 
     Private Sub 会計_入力画面_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        関数部0.データー入力中の規制解除()
+        If Not Application.OpenForms.OfType(Of 仕訳簡単入力)().Any() Then 関数部0.データー入力中の規制解除()
     End Sub
 
 End Class

@@ -37,6 +37,7 @@ Public Class 仕訳入力Test
         Assert.Equal(-1, 帳.Rows(2)("貸借区分"))
         Assert.Equal("1110", 帳.Rows(2)("相手科目ID"))
         Assert.Equal(6000.0, 帳.Rows(2)("原価"))
+        Assert.Equal({0.0, 0.0}, {帳.Rows(0)("原価"), 帳.Rows(1)("原価")})
         Dim 出納 As DataTable = 表("SELECT * FROM 商品出納帳")
         Assert.Equal(-2.0, 出納.Rows(0)("数量"))
         Assert.Equal(-1, 出納.Rows(0)("貸借区分"))
@@ -125,11 +126,12 @@ Public Class 仕訳入力Test
         一覧.Com修正.PerformClick()
         Dim 画面 As 会計_入力画面 = 開いている入力画面("会計_仕入売上処理")
         Assert.Equal("2", CStr(画面.Grid商品.Rows(0).Cells("数量").Value))
-        画面.Grid仕訳.Rows(0).Cells("金額").Value = 12000
-        画面.Grid仕訳.Rows(1).Cells("金額").Value = 12000
+        セルに打つ(画面.Grid仕訳, 0, "金額", "12,000")
+        セルに打つ(画面.Grid仕訳, 1, "金額", "12,000")
         画面.Com保存.PerformClick()
         Assert.Equal(1, 表("SELECT * FROM 主仕訳").Rows.Count)
         Assert.Equal(12000.0, 表("SELECT 金額 FROM 仕訳帳 WHERE 仕訳番号 = ? AND 科目ID = '4110'", 番号).Rows(0)(0))
+        Assert.Equal(6000.0, 表("SELECT SUM(原価) FROM 仕訳帳 WHERE 仕訳番号 = ?", 番号).Rows(0)(0))
         Assert.Equal(1, 表("SELECT * FROM 商品出納帳").Rows.Count)
         一覧.Com複写.PerformClick()
         開いている入力画面("会計_仕入売上処理").Com保存.PerformClick()

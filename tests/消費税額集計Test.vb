@@ -65,7 +65,7 @@ Public Class 消費税額集計Test
         Assert.Equal(6500.0, 値(F, F.DataGridView1.Rows.Count - 1, "販売額8％"))
         Assert.Contains("1000", F.Lbl集計外額表示.Text)
         For Each 順 As RadioButton In {F.Option降順, F.Option昇順}
-            F.GetType().GetField("対象列", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(F, CShort(F.DataGridView1.Columns("販売額").Index))
+            見出しを押す(F.DataGridView1, F.DataGridView1.Columns("販売額").Index)
             マウス押す(順, MouseButtons.Left)
             Assert.Equal("合計", 値(F, F.DataGridView1.Rows.Count - 1, "ID"))
             Assert.Equal(3, F.DataGridView1.Rows.Count)

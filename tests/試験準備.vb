@@ -113,6 +113,20 @@ Public Module 試験準備
         Return 対象.GetType().GetField(名前, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(対象)
     End Function
 
+    ''' <summary>人が打つように、セルを編集して文字を確定する。</summary>
+    Public Sub セルに打つ(ByVal G As DataGridView, ByVal 行 As Integer, ByVal 列 As String, ByVal 文字 As String)
+        G.CurrentCell = G.Rows(行).Cells(列)
+        G.BeginEdit(True)
+        G.EditingControl.Text = 文字
+        G.EndEdit()
+    End Sub
+
+    ''' <summary>一覧の列の見出しをクリックする (Mono の DataGridView が見出しで起こすのは ColumnHeaderMouseClick)。</summary>
+    Public Sub 見出しを押す(ByVal G As DataGridView, ByVal 列 As Integer)
+        GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(G,
+            New Object() {New DataGridViewCellMouseEventArgs(列, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+    End Sub
+
     ''' <summary>コントロールを人がクリックしたように (OnClick)。</summary>
     Public Sub クリック(ByVal C As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, New Object() {EventArgs.Empty})
