@@ -73,8 +73,12 @@ Partial Public Class 顧客_DM印刷
     End Sub
     Private Sub 顧客_DM印刷_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If FUN抽出済みファイルの有無("全顧客") = 1 Then
+            Dim 選んだ名簿 As String = Comb抽出済み名簿.Text
             Call 全顧客のファイル作成("全顧客")
+            RemoveHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
             Call Comb抽出済へ抽出済みリスト設定(Comb抽出済み名簿)
+            Comb抽出済み名簿.Text = 選んだ名簿
+            AddHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
         End If
         If Trim(Comb抽出済み名簿.Text) = "" Then
             ' The handler is detached while the fallback item is put in, so the selection change

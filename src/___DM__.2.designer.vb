@@ -297,6 +297,7 @@ Partial Class 顧客_DM印刷
         Me.Comダウン.Name = "Comダウン"
         Me.Comダウン.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Comダウン.Size = New System.Drawing.Size(19, 19)
+        Me.Comダウン.Font = New System.Drawing.Font("MS UI Gothic", 5.0!)
         Me.Comダウン.TabIndex = 9
         Me.Comダウン.Text = "▼"
         Me.ToolTip1.SetToolTip(Me.Comダウン, "印刷する頁を 順次 切換えます")
@@ -311,6 +312,7 @@ Partial Class 顧客_DM印刷
         Me.Comアップ.Name = "Comアップ"
         Me.Comアップ.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Comアップ.Size = New System.Drawing.Size(19, 19)
+        Me.Comアップ.Font = New System.Drawing.Font("MS UI Gothic", 5.0!)
         Me.Comアップ.TabIndex = 8
         Me.Comアップ.Text = "▲"
         Me.ToolTip1.SetToolTip(Me.Comアップ, "印刷する頁を 順次 切換えます")
@@ -635,7 +637,7 @@ Partial Class 顧客_DM印刷
         Me.Lbl総頁数.Location = New System.Drawing.Point(67, 145)
         Me.Lbl総頁数.Name = "Lbl総頁数"
         Me.Lbl総頁数.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Lbl総頁数.Size = New System.Drawing.Size(33, 12)
+        Me.Lbl総頁数.Size = New System.Drawing.Size(33, 16)
         Me.Lbl総頁数.TabIndex = 7
         '
         'Label頁
@@ -1129,7 +1131,7 @@ Partial Class 顧客_DM印刷
         Me.Lbl対象者総数.Location = New System.Drawing.Point(51, 459)
         Me.Lbl対象者総数.Name = "Lbl対象者総数"
         Me.Lbl対象者総数.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Lbl対象者総数.Size = New System.Drawing.Size(77, 18)
+        Me.Lbl対象者総数.Size = New System.Drawing.Size(77, 22)
         Me.Lbl対象者総数.TabIndex = 60
         Me.Lbl対象者総数.TextAlign = System.Drawing.ContentAlignment.TopRight
         '

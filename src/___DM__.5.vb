@@ -179,10 +179,15 @@ Partial Public Class 顧客_DM印刷
             '文面表示
             TXT文面名.Text = 文面名
             Combo用紙サイズ.Text = 用紙サイズ
+            文面用紙の向き = FUN文面用紙向き(文面名)
             Call 文面の単頁印刷("画面", Nothing)
         Else
             Call Optリスト_MouseDown(Optリスト_DM用, New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 0, 0, 0, 0))
         End If
+    End Sub
+    Private Sub DataGridView1_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.ColumnHeaderMouseClick
+        'Mono の DataGridView は 見出しでは CellMouseDown を起こさないので、ここで並替対象を選ぶ
+        DataGridView1_CellMouseDown(sender, e)
     End Sub
     Private Sub DataGridView1_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDown
 

@@ -135,11 +135,19 @@ Partial Public Class 顧客_DM印刷
 
     Public Sub DM印刷入口(ByRef 抽出済テーブル名 As String)
 
-        RemoveHandler Load, AddressOf 顧客_DM印刷_Load
-        顧客_DM印刷_Load(Me, New System.EventArgs)
-        RemoveHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
-        Comb抽出済み名簿.Text = 抽出済テーブル名
-        AddHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
+        If Me.Visible Then
+            '開いている画面は Load をし直さず、名簿の一覧を読み直して新しいリストを選ぶ (選ぶとそのリストを読む)
+            RemoveHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
+            Call 顧客抽出SUB.Comb抽出済へ抽出済みリスト設定(Comb抽出済み名簿)
+            AddHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
+            Comb抽出済み名簿.Text = 抽出済テーブル名
+        Else
+            RemoveHandler Load, AddressOf 顧客_DM印刷_Load
+            顧客_DM印刷_Load(Me, New System.EventArgs)
+            RemoveHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
+            Comb抽出済み名簿.Text = 抽出済テーブル名
+            AddHandler Comb抽出済み名簿.SelectedIndexChanged, AddressOf Comb抽出済み名簿_SelectedIndexChanged
+        End If
 
         Me.BringToFront()
         If Me.WindowState = FormWindowState.Minimized Then Me.WindowState = FormWindowState.Normal

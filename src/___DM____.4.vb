@@ -166,6 +166,8 @@ Partial Public Class 顧客_DM文面編集
 
                 Txtロゴ横幅(POS).Text = dt.Rows(I)("サイズX")
                 Txtロゴ高さ(POS).Text = dt.Rows(I)("サイズY")
+                Slider横幅(POS).Value = Math.Min(Math.Max(CInt(Val(Txtロゴ横幅(POS).Text)), Slider横幅(POS).Minimum), Slider横幅(POS).Maximum)
+                Slider高さ(POS).Value = Math.Min(Math.Max(CInt(Val(Txtロゴ高さ(POS).Text)), Slider高さ(POS).Minimum), Slider高さ(POS).Maximum)
                 Txtロゴ_X(POS).Text = dt.Rows(I)("POSX")
                 Txtロゴ_Y(POS).Text = dt.Rows(I)("POSY")
                 Checkロゴ表示有無(POS).CheckState = dt.Rows(I)("表示有無")

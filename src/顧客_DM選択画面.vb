@@ -251,7 +251,7 @@ Public Class 顧客リスト印刷
             X = EMM.MarginBounds.Left
             For Each C As DataGridViewColumn In 列
                 Dim V As Object = R.Cells(C.Index).Value
-                G.DrawString(If(V Is Nothing OrElse IsDBNull(V), "", Format(V, C.DefaultCellStyle.Format)), 字, Brushes.Black, X, Y)
+                G.DrawString(If(V Is Nothing OrElse IsDBNull(V), "", Format(V, C.DefaultCellStyle.Format)), 字, Brushes.Black, New RectangleF(X, Y, C.Width * 縮尺, 行高), New StringFormat(StringFormatFlags.NoWrap))
                 X += C.Width * 縮尺
             Next
             Y += 行高

@@ -29,12 +29,13 @@ Public Class DM印刷Test
         モーダル操作(答える(DialogResult.OK))
         抽出.Com抽出.PerformClick()
         Assert.Equal(1, 顧客抽出SUB.FUN抽出済みファイルの有無("1番目"))
-        抽出.Txtリスト名.Text = "上得意"
+        抽出.Txtリスト名.Text = "春の上得意"
         抽出.Com抽出.PerformClick()
+        Application.DoEvents()
         Dim F As 顧客_DM印刷 = MyProject.Forms.顧客_DM印刷
-        Assert.Equal("上得意", F.Comb抽出済み名簿.Text)
-        Assert.Equal("買上累計", 顧客抽出SUB.FUN抽出データのタイプ("上得意"))
-        Assert.Equal(3500.0, 表("SELECT お買上累計 FROM 上得意 WHERE 顧客ID = '000001'").Rows(0)(0))
+        Assert.Equal("春の上得意", F.Comb抽出済み名簿.Text)
+        Assert.Equal("買上累計", 顧客抽出SUB.FUN抽出データのタイプ("春の上得意"))
+        Assert.Equal(3500.0, 表("SELECT お買上累計 FROM 春の上得意 WHERE 顧客ID = '000001'").Rows(0)(0))
         Assert.Equal(2, F.DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow))
         F.Close()
     End Sub
@@ -100,6 +101,19 @@ Public Class DM印刷Test
         マウス押す(F.Com削除, MouseButtons.Right)
         Assert.Equal(1, 顧客抽出SUB.FUN抽出済みファイルの有無("旧案内"))
         Assert.ThrowsAny(Of Exception)(Sub() 表("SELECT * FROM 旧案内"))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 見出しで選んだ列で並べ替える()
+        新しいデータで起動()
+        顧客を入れる(3)
+        実行("UPDATE MT_顧客台帳 SET 訪問順 = 9 WHERE 顧客ID = '000001'")
+        顧客抽出SUB.リスト作成("案内先", "顧客基本")
+        Dim F As 顧客_DM印刷 = 開く("案内先")
+        見出しを押す(F.DataGridView1, F.DataGridView1.Columns("顧客ID").Index)
+        マウス押す(F.Option降順, MouseButtons.Left)
+        Assert.Equal("000003", CStr(F.DataGridView1.Rows(0).Cells("顧客ID").Value))
         F.Close()
     End Sub
 

@@ -37,6 +37,10 @@ Public Class DM文面編集Test
         Assert.Equal("ご案内申し上げます", 読んだ)
         Assert.Equal("謹んでご案内", 表("SELECT コメント FROM DM共通文データ WHERE F_NAME = '秋の案内' AND [NO] = 0").Rows(0)(0))
         Assert.Equal(行数, 表("SELECT * FROM DM共通文データ").Rows.Count)
+        Call New Bitmap(20, 10).Save(IO.Path.Combine(GLV.GFD1, "ZUG", "ロゴ.png"))
+        実行("INSERT INTO DM画像データ VALUES ('秋の案内', 'ロゴ.png', 0, 1, 10, 10, 3000, 2000)")
+        編集する("修正", "秋の案内", Sub(F) F.Com保存.PerformClick(), 答える(DialogResult.Yes))
+        Assert.Equal({3000.0, 2000.0}, 表("SELECT サイズX, サイズY FROM DM画像データ WHERE F_NAME = '秋の案内'").Rows(0).ItemArray.Select(Function(V) CDbl(V)).ToArray())
     End Sub
 
     <Fact>
