@@ -68,14 +68,20 @@ Public Class MDI親
     Private Sub mnu控えを取る_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim 先 As String = 控えのフォルダー("データーの控え 保存先フォルダー設定")
         If 先 = "キャンセル" Then Exit Sub
-        Call New バックアップSUB().旧帳簿の控えを取って置く(先 & "控え" & Format(Now, "yyyyMMdd_HHmmss"))
+        Dim 控え As String = 先 & "控え" & Format(Now, "yyyyMMdd_HHmmss")
+        Call New バックアップSUB().旧帳簿の控えを取って置く(控え)
+        If Not IO.File.Exists(IO.Path.Combine(控え, "財務.MDB")) Then
+            MsgBox("データーの控えを 取れませんでした" & vbCr & vbCr & 先, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
         MsgBox("データーの控えを 取りました" & vbCr & vbCr & 先, MsgBoxStyle.Information)
     End Sub
 
     Private Sub mnu控えの削除_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim 先 As String = 控えのフォルダー("削除する 控えのフォルダー設定")
         If 先 = "キャンセル" Then Exit Sub
-        If IO.Path.GetFullPath(先) = IO.Path.GetFullPath(GLV.GFD1) Then
+        '帳簿データの有るフォルダーも、それを含むフォルダーも削除しない
+        If (IO.Path.GetFullPath(GLV.GFD1).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar).StartsWith(IO.Path.GetFullPath(先).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar) Then
             MsgBox("[ " & GLV.GFD1 & " ]フォルダーは 帳簿データの 有るフォルダーです", MsgBoxStyle.Critical)
             Exit Sub
         End If

@@ -156,7 +156,7 @@
         Me.Lbl日付本日.Location = New System.Drawing.Point(282, 36)
         Me.Lbl日付本日.Name = "Lbl日付本日"
         Me.Lbl日付本日.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Lbl日付本日.Size = New System.Drawing.Size(195, 29)
+        Me.Lbl日付本日.Size = New System.Drawing.Size(260, 29)
         Me.Lbl日付本日.TabIndex = 1
         Me.Lbl日付本日.Text = "Label1"
         Me.Lbl日付本日.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -166,10 +166,10 @@
         Me.Lbl先日付B.BackColor = System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.Lbl先日付B.Cursor = System.Windows.Forms.Cursors.Default
         Me.Lbl先日付B.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.Lbl先日付B.Location = New System.Drawing.Point(383, 185)
+        Me.Lbl先日付B.Location = New System.Drawing.Point(391, 185)
         Me.Lbl先日付B.Name = "Lbl先日付B"
         Me.Lbl先日付B.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Lbl先日付B.Size = New System.Drawing.Size(96, 13)
+        Me.Lbl先日付B.Size = New System.Drawing.Size(122, 16)
         Me.Lbl先日付B.TabIndex = 6
         Me.Lbl先日付B.Text = "Label3"
         Me.Lbl先日付B.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -179,7 +179,7 @@
         Me.Label3.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.Label3.Cursor = System.Windows.Forms.Cursors.Default
         Me.Label3.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.Label3.Location = New System.Drawing.Point(360, 185)
+        Me.Label3.Location = New System.Drawing.Point(374, 185)
         Me.Label3.Name = "Label3"
         Me.Label3.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Label3.Size = New System.Drawing.Size(15, 13)
@@ -194,7 +194,7 @@
         Me.Lbl先日付A.Location = New System.Drawing.Point(250, 185)
         Me.Lbl先日付A.Name = "Lbl先日付A"
         Me.Lbl先日付A.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Lbl先日付A.Size = New System.Drawing.Size(96, 13)
+        Me.Lbl先日付A.Size = New System.Drawing.Size(122, 16)
         Me.Lbl先日付A.TabIndex = 4
         Me.Lbl先日付A.Text = "Label1"
         Me.Lbl先日付A.TextAlign = System.Drawing.ContentAlignment.TopCenter

@@ -104,7 +104,7 @@ Friend Class カレンダー表示
 
         日付表示()
 
-        Picture外枠.Focus()
+        If Picture外枠.CanSelect Then Picture外枠.Focus()
     End Sub
 
 

@@ -92,9 +92,9 @@ Partial Friend Class バーコードラベル作成_印刷
         ' this page starts at label 25.
         SC = CType(SC別 * 最大列数 * 最大段数, Short)
 
-        ' Label data is reloaded only for page 1 or in 変更 mode. Later pages reuse the arrays
-        ' filled when page 1 was drawn.
-        If SC別 = 0 Or Trim(Lbl編集モード.Text) = "変更" Then
+        ' Label data is reloaded for page 1, in 変更 mode and for later pages on the screen. Later
+        ' printed pages reuse the arrays filled when page 1 was printed.
+        If SC別 = 0 Or Trim(Lbl編集モード.Text) = "変更" Or (PLM = "画面" And SC別 > 0) Then
             印刷用ラベル候補作成(印刷片数MAX, 候補商品ID, 型式, 税込単価, 容量, 摘要1, 摘要2, 摘要3, 管理有無, バーコード)
         End If
 

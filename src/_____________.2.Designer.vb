@@ -212,6 +212,7 @@ Partial Class バーコードラベル作成_印刷
 		Me.Com削除.Name = "Com削除"
 		Me.Com削除.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.Com削除.Size = New System.Drawing.Size(122, 19)
+		Me.Com削除.Font = New System.Drawing.Font("MS UI Gothic", 7.0!)
 		Me.Com削除.TabIndex = 16
 		Me.Com削除.Text = "削　　除"
 		Me.ToolTip1.SetToolTip(Me.Com削除, "保存済みラベル 及び 作成中のラベルを 削除します。")
@@ -740,6 +741,7 @@ Partial Class バーコードラベル作成_印刷
 		Me.Comダウン.Name = "Comダウン"
 		Me.Comダウン.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.Comダウン.Size = New System.Drawing.Size(19, 15)
+		Me.Comダウン.Font = New System.Drawing.Font("MS UI Gothic", 5.0!)
 		Me.Comダウン.TabIndex = 13
 		Me.Comダウン.Text = "▼"
 		Me.Comダウン.UseVisualStyleBackColor = False
@@ -753,6 +755,7 @@ Partial Class バーコードラベル作成_印刷
 		Me.Comアップ.Name = "Comアップ"
 		Me.Comアップ.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.Comアップ.Size = New System.Drawing.Size(19, 17)
+		Me.Comアップ.Font = New System.Drawing.Font("MS UI Gothic", 5.0!)
 		Me.Comアップ.TabIndex = 12
 		Me.Comアップ.Text = "▲"
 		Me.Comアップ.UseVisualStyleBackColor = False

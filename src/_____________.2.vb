@@ -401,10 +401,11 @@ Partial Friend Class バーコードラベル作成_印刷
         プレビュー(e)
         縮小率 = 縮小率JJ
         PIEXL変換 = 縮小率 * 3.78
-        バーコードラベル_連続印刷_通常(Nothing, "画面", "枠有")
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             通常用バーコードラベルのテーブルへ移動()
+            最終頁表示()
         End If
+        バーコードラベル_連続印刷_通常(Nothing, "画面", "枠有")
     End Sub
 
     Public Sub 通常用バーコードラベルのテーブルへ移動()

@@ -167,6 +167,7 @@ Public Class バーコードラベル用紙設定
             End If
         Next
         設定書込み("バーコードラベル設定値", 番号, 列, 値)
+        各種設定値.各種設定値_書き替え("バーコードラベル規定値", CStr(番号))
         Me.DialogResult = DialogResult.OK
     End Sub
 

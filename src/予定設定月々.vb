@@ -54,7 +54,7 @@ Public Class 予定設定月々
     Private Sub Com登録_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Com登録.Click
         Dim 日 As Integer = Val(StrConv(Txt日.Text, VbStrConv.Narrow))
         Dim 開始 As String = 予定設定日々.FUN時刻点検(Txt開始時刻.Text)
-        If 日 < 1 OrElse 日 > 31 OrElse (Trim(Txt開始時刻.Text) <> "" And 開始 = "") Then
+        If 日 < 1 OrElse 日 > 31 OrElse 開始 = "" Then
             MsgBox("日 又は 時刻入力間違い", MsgBoxStyle.Exclamation)
             Exit Sub
         End If

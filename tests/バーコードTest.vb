@@ -127,6 +127,7 @@ Public Class バーコードTest
         Dim 通常 As DataTable = 表("SELECT * FROM バーコードラベル通常TBL")
         Assert.Equal(3, 通常.Rows.Count)
         Assert.Equal(Today.ToString("yyyy/MM/dd"), 通常.Rows(0)("登録日付"))
+        Assert.Equal(0, 欄(F, "印刷片数MAX"))
         F.Close()
     End Sub
 
@@ -156,13 +157,17 @@ Public Class バーコードTest
         モーダル操作(Sub(G)
                        Dim 画面 As バーコードラベル用紙設定 = G
                        Assert.Equal(3.0, Val(画面.Grid寸法.Rows(6).Cells("値").Value))
+                       画面.Txt番号.Text = "2"
                        画面.Grid寸法.Rows(6).Cells("値").Value = 2
                        画面.Com画面確認.PerformClick()
                        Assert.Equal(2S, 欄(F, "最大列数"))
                        画面.Com保存.PerformClick()
                    End Sub)
         F.COMラベル用紙設定.PerformClick()
-        Assert.Equal(2, 表("SELECT 最大列数 FROM バーコードラベル設定値 WHERE [NO] = 1").Rows(0)(0))
+        Assert.Equal(2, 表("SELECT 最大列数 FROM バーコードラベル設定値 WHERE [NO] = 2").Rows(0)(0))
+        Assert.Equal(2S, 欄(F, "最大列数"))
+        F.Close()
+        F = 開く()
         Assert.Equal(2S, 欄(F, "最大列数"))
         F.Close()
     End Sub
@@ -176,6 +181,20 @@ Public Class バーコードTest
             F.最終頁表示()
             Assert.Equal(If(I <= 21, "1", "2"), F.Lbl総頁数.Text)
         Next
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 保存で二頁目に入ると二頁目の見本に新しいラベルを描く()
+        新しいデータで起動()
+        顧客と商品を入れる()
+        For I As Integer = 1 To 20
+            実行("INSERT INTO バーコードラベル編集用TBL (商品コード, 型式, 仕入単価, 売単価, 税込単価, 容量, 摘要1, 摘要2, 摘要3, バーコード, 管理) VALUES ('000001', 'テレビ', 1, 1, 1, ' ', ' ', ' ', ' ', ?, 1)", "20000000" & Format(I, "00000"))
+        Next
+        Dim F As バーコードラベル作成_印刷 = 開く()
+        三枚保存する(F)
+        Assert.Equal("2", F.Txt現在頁.Text)
+        Assert.Equal(23, 欄(F, "印刷片数MAX"))
         F.Close()
     End Sub
 

@@ -96,12 +96,15 @@ Public Class 予定カレンダーTest
                    Sub(F)
                        Dim 画面 As 予定設定月々 = F
                        画面.Txt日.Text = "25"
+                       画面.Txt用件内訳.Text = "家賃の振込"
+                       画面.Com登録.PerformClick()
                        画面.Txt開始時刻.Text = "1000"
                        画面.Txt用件内訳.Text = "家賃の振込"
                        画面.Com登録.PerformClick()
                    End Sub,
-                   答える(DialogResult.OK))
+                   答える(DialogResult.OK), 答える(DialogResult.OK))
         MyProject.Forms.予定カレンダー定期.ShowDialog()
+        Assert.Equal(1, 追加後.Rows.Count)
         Assert.Equal("25", 追加後.Rows(0)("日"))
         Assert.Equal("10:00", 追加後.Rows(0)("開始時刻"))
         Assert.Equal(0, 表("SELECT * FROM 予定_毎月").Rows.Count)

@@ -79,6 +79,26 @@ Public Class 記録とバックアップTest
         MyProject.Forms.MDI親.mnuデーターのバックアップ.DropDownItems(1).PerformClick()
         Assert.False(IO.Directory.Exists(控え))
         Assert.True(IO.File.Exists(フォルダ & "財務.MDB"))
+        Dim 言葉 As String = ""
+        フォルダーを選ぶ(フォルダ, Sub(G)
+                                言葉 = 欄(G, "msgbox_text")
+                                G.DialogResult = DialogResult.OK
+                            End Sub)
+        MyProject.Forms.MDI親.mnuデーターのバックアップ.DropDownItems(0).PerformClick()
+        Assert.Contains("取れませんでした", 言葉)
+    End Sub
+
+    <Fact>
+    Public Sub 帳簿データを含むフォルダーは控えとして消さない()
+        新しいデータで起動()
+        Dim 親 As String = IO.Path.Combine(IO.Path.GetTempPath(), "brinotor_bak_" & Guid.NewGuid().ToString("N"))
+        Dim フォルダ As String = IO.Path.Combine(親, "データ") & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(フォルダ)
+        Environment.SetEnvironmentVariable("BRINOTOR_DATA", フォルダ)
+        スタート.起動準備()
+        フォルダーを選ぶ(フォルダ & "..", 答える(DialogResult.OK), 答える(DialogResult.OK))
+        MyProject.Forms.MDI親.mnuデーターのバックアップ.DropDownItems(1).PerformClick()
+        Assert.True(IO.File.Exists(フォルダ & "財務.MDB"))
     End Sub
 
     <Fact>
