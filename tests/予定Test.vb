@@ -98,6 +98,7 @@ Public Class 予定Test
         Assert.Equal(2, 頁数)
         Assert.Contains("本日の予定一覧", 文字)
         Assert.Contains("明日の用件", 文字)
+        Assert.Equal(40, Text.RegularExpressions.Regex.Matches(文字, "本日の用件").Count)
     End Sub
 
 End Class
