@@ -183,7 +183,7 @@ Public Class DM印刷Test
     <Fact>
     Public Sub 葉書と氏名の一覧と顧客台帳を画面に出し表示頁を刷る()
         新しいデータで起動()
-        顧客を入れる(3)
+        顧客を入れる(45)
         顧客抽出SUB.リスト作成("案内先", "顧客基本")
         Dim F As 顧客_DM印刷 = 開く("案内先")
         マウス押す(F.Opt葉書, MouseButtons.Left)
@@ -196,6 +196,7 @@ Public Class DM印刷Test
         Dim 頁数 As Integer
         Dim 文字 As String = 印刷を待つ(前, 頁数)
         Assert.Contains("顧客２ 太郎", 文字)
+        Assert.Contains("顧客４５ 太郎", 文字)
         F.Picture1.Image = Nothing
         マウス押す(F.Opt顧客台帳, MouseButtons.Left)
         Assert.NotNull(F.Picture1.Image)
@@ -243,23 +244,6 @@ Public Class DM印刷Test
         Threading.Thread.Sleep(1500)
         Assert.Equal(1, 断り)
         Assert.Empty(印刷済みPDF().Except(前))
-        F.Close()
-    End Sub
-
-    <Fact>
-    Public Sub 氏名の一覧は頁の下の名前まで紙に刷る()
-        新しいデータで起動()
-        顧客を入れる(45)
-        顧客抽出SUB.リスト作成("案内先", "顧客基本")
-        Dim F As 顧客_DM印刷 = 開く("案内先")
-        マウス押す(F.OPT氏名のみ, MouseButtons.Left)
-        Dim 前 As String() = 印刷済みPDF()
-        モーダル操作(答える(DialogResult.Yes))
-        マウス押す(F.Com表示頁印刷, MouseButtons.Left)
-        Dim 頁数 As Integer
-        Dim 文字 As String = 印刷を待つ(前, 頁数)
-        Assert.Contains("顧客１ 太郎", 文字)
-        Assert.Contains("顧客４５ 太郎", 文字)
         F.Close()
     End Sub
 
