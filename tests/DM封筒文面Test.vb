@@ -6,6 +6,11 @@ Public Class DM封筒文面Test
         実行("INSERT INTO MT_顧客台帳 (顧客ID, 氏名, 顧客かな名, 郵便番号, 新住所, 訪問順) VALUES ('000001', '山田太郎', 'ﾔﾏﾀﾞ', '1230004', '東京都千代田区', 1)")
         Dim F As 顧客_DM印刷 = MyProject.Forms.顧客_DM印刷
         F.Show()
+        '人が画面の出るのを待つように、X の窓の知らせ (ResizeEnd での再描画など) を先に済ませる
+        For I As Integer = 1 To 5
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Next
         Return F
     End Function
 
