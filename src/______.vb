@@ -54,8 +54,8 @@ Partial Friend Class 予定お知らせ
 		Dim 未処理予定有無 As Boolean
 		Dim 明後日予定有無 As Boolean
 		
-		' A setting of 0 returns without showing or disposing the form.
-		If CDbl(各種設定値.Fun各種設定値読込み("起動時予定表示")) = 0 Then
+		' A setting of 0 returns without showing or disposing the form, unless MODE is "強制".
+		If CDbl(各種設定値.Fun各種設定値読込み("起動時予定表示")) = 0 And MODE <> "強制" Then
 			'予定表表示なし
 			
 		Else

@@ -249,7 +249,8 @@ Public Class 会計_入力画面
             仕訳データー書込.商品出納帳へ書込み(L主処理, 仕客ID, 仕訳NO, FKIN, FMEMO, G_商品ID, 入出庫数, 品売価, 品税込売価, 課税率, ZLR, 商品メモ, 請求書用品名, 設定月度)
             If L主処理 = "売上" Then 仕訳データー書込.購入記録簿ヘ記録(仕客ID, 仕訳NO, G_商品ID, 入出庫数, 品売価, 品税込売価, 商品メモ, 今年月日, 売振替額合計)
         End If
-        If Array.IndexOf(FB, GLV.CD消費税ーー) >= 0 Then
+        '商品の行がある仕訳の税率は 商品出納帳 の 課税率 なので、税率MEMTBL (消費税額集計の その他分) には 商品の無い仕訳だけを書く
+        If Array.IndexOf(FB, GLV.CD消費税ーー) >= 0 AndAlso Not G_商品ID.Any(Function(ID) ID <> "") Then
             Dim OleDbConnection As New OleDbConnection(GLV.CONS)
             OleDbConnection.Open()
             Dim OleDbCommand As New OleDbCommand("INSERT INTO 税率MEMTBL (仕訳番号, 税率) VALUES (?, ?)", OleDbConnection)

@@ -14,9 +14,19 @@ Public Class 印刷FORM
             Dim pHeight As Single = pSt.Height - 50
             pPreviewD.SetBounds(0, 0, pHeight / 1.4, pHeight)
             pPreviewD.Document = PD
+            Dim 横長 As Boolean = PD.DefaultPageSettings.Landscape AndAlso Type.GetType("Mono.Runtime") IsNot Nothing
+            If 横長 Then AddHandler PD.QueryPageSettings, AddressOf 横長の用紙
             pPreviewD.ShowDialog()
+            If 横長 Then RemoveHandler PD.QueryPageSettings, AddressOf 横長の用紙
             pPreviewD.Dispose()
         End If
+    End Sub
+
+    ''' <summary>Mono のプレビューは 用紙の幅と高さで頁を作り Landscape を見ないので、プレビューの間だけ 幅と高さを入れ替えた縦の用紙にする。</summary>
+    Private Shared Sub 横長の用紙(ByVal sender As Object, ByVal e As QueryPageSettingsEventArgs)
+        Dim P As PaperSize = e.PageSettings.PaperSize
+        e.PageSettings.PaperSize = New PaperSize(P.PaperName, P.Height, P.Width)
+        e.PageSettings.Landscape = False
     End Sub
 
     ''' <summary>印刷制御 が Mono で頁に渡した Graphics。</summary>

@@ -59,6 +59,7 @@ Partial Public Class 帳簿_消費税額集計
     End Sub
 
     Private Sub 一覧頁印字(ByVal EMM As PrintPageEventArgs, ByVal 列一覧 As List(Of Integer), ByVal 行一覧 As List(Of Integer), ByVal 頁 As String)
+        列一覧 = 列一覧.FindAll(Function(C) DataGridView1.Columns(C).Visible)
         Dim G As Graphics = EMM.Graphics
         Dim 字 As New Font("ＭＳ ゴシック", 9)
         Dim 左 As Single = EMM.MarginBounds.Left

@@ -17,7 +17,7 @@ Public Class 仕訳入力Test
     End Function
 
     <Fact>
-    Public Sub 商品の売上は仕訳帳と出納帳と購入記録と税率に書く()
+    Public Sub 商品の売上は仕訳帳と出納帳と購入記録に書く()
         新しいデータで起動()
         顧客と商品を入れる()
         テンプレート(1001, "売上", "テレビ販売", "000100", {"1110", 11000, "4110", 10000}, {"", 0, "2130", 1000})
@@ -45,7 +45,6 @@ Public Class 仕訳入力Test
         Dim 記録 As DataTable = 表("SELECT * FROM 購入記録")
         Assert.Equal(2.0, 記録.Rows(0)("入出庫数"))
         Assert.Equal(#12/10/2026#, 記録.Rows(0)("購入年月日"))
-        Assert.Equal(0.1, 表("SELECT 税率 FROM 税率MEMTBL WHERE 仕訳番号 = ?", 番号).Rows(0)(0))
     End Sub
 
     <Fact>
