@@ -184,7 +184,7 @@ Partial Class 顧客_DM印刷
         Me.Optリスト_宛名用.Location = New System.Drawing.Point(118, 11)
         Me.Optリスト_宛名用.Name = "Optリスト_宛名用"
         Me.Optリスト_宛名用.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Optリスト_宛名用.Size = New System.Drawing.Size(99, 17)
+        Me.Optリスト_宛名用.Size = New System.Drawing.Size(108, 17)
         Me.Optリスト_宛名用.TabIndex = 55
         Me.Optリスト_宛名用.Text = "宛名専用リスト"
         Me.ToolTip1.SetToolTip(Me.Optリスト_宛名用, "顧客名が 重複しないリストを 表示します")
@@ -678,7 +678,7 @@ Partial Class 顧客_DM印刷
         Me.Lblスラッシュ.Location = New System.Drawing.Point(55, 145)
         Me.Lblスラッシュ.Name = "Lblスラッシュ"
         Me.Lblスラッシュ.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Lblスラッシュ.Size = New System.Drawing.Size(16, 12)
+        Me.Lblスラッシュ.Size = New System.Drawing.Size(16, 16)
         Me.Lblスラッシュ.TabIndex = 22
         Me.Lblスラッシュ.Text = "/"
         Me.Lblスラッシュ.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -692,7 +692,7 @@ Partial Class 顧客_DM印刷
         Me.Label3.Location = New System.Drawing.Point(6, 12)
         Me.Label3.Name = "Label3"
         Me.Label3.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label3.Size = New System.Drawing.Size(36, 22)
+        Me.Label3.Size = New System.Drawing.Size(36, 30)
         Me.Label3.TabIndex = 37
         Me.Label3.Text = "用紙サイズ"
         '

@@ -60,7 +60,7 @@
         Me.Com前年.Location = New System.Drawing.Point(545, 22)
         Me.Com前年.Name = "Com前年"
         Me.Com前年.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Com前年.Size = New System.Drawing.Size(21, 19)
+        Me.Com前年.Size = New System.Drawing.Size(21, 21)
         Me.Com前年.TabIndex = 11
         Me.Com前年.Text = "▲"
         Me.Com前年.UseVisualStyleBackColor = False
@@ -73,7 +73,7 @@
         Me.Com次年.Location = New System.Drawing.Point(545, 39)
         Me.Com次年.Name = "Com次年"
         Me.Com次年.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Com次年.Size = New System.Drawing.Size(21, 19)
+        Me.Com次年.Size = New System.Drawing.Size(21, 21)
         Me.Com次年.TabIndex = 10
         Me.Com次年.Text = "▼"
         Me.Com次年.UseVisualStyleBackColor = False
@@ -87,7 +87,7 @@
         Me.Com前月.Location = New System.Drawing.Point(545, 78)
         Me.Com前月.Name = "Com前月"
         Me.Com前月.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Com前月.Size = New System.Drawing.Size(21, 19)
+        Me.Com前月.Size = New System.Drawing.Size(21, 21)
         Me.Com前月.TabIndex = 0
         Me.Com前月.Text = "▲"
         Me.Com前月.UseVisualStyleBackColor = False
@@ -101,7 +101,7 @@
         Me.Com次月.Location = New System.Drawing.Point(545, 96)
         Me.Com次月.Name = "Com次月"
         Me.Com次月.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Com次月.Size = New System.Drawing.Size(21, 19)
+        Me.Com次月.Size = New System.Drawing.Size(21, 21)
         Me.Com次月.TabIndex = 1
         Me.Com次月.Text = "▼"
         Me.Com次月.UseVisualStyleBackColor = False

@@ -53,7 +53,7 @@ Partial Public Class 顧客_DM印刷
         宛名ラベル一名分_印字(GP, EMM, PLM, 客ID, 開始位置, 列位置, 段位置, 縮小率, 高さ, 枠有無, 家族名, フォント)
         Dim 番号 As String = Strings.Right("000000000000" & Trim(客ID), 12)
         番号 &= バーコード作成.FUNチェックデジット(番号)
-        バーコード作成.JANバーコード作成(If(PLM = "画面", Nothing, EMM), GP, 番号, (列位置 + 縮小率 * 0.7) * 2.5, (段位置 + 高さ * 0.79) * 2.5, 0.7, フォント, 0)
+        バーコード作成.JANバーコード作成(If(PLM = "画面", Nothing, EMM), GP, 番号, (列位置 + 縮小率 * 0.7) * 2.5, (段位置 + 高さ * 0.81) * 2.5, 0.6, フォント, 0)
     End Sub
 
     Private Shared Sub ラベル枠(ByVal G As Graphics, ByVal X As Single, ByVal Y As Single, ByVal 幅 As Single, ByVal 高さ As Single, ByVal 枠有無 As String)
