@@ -62,6 +62,8 @@ Public Class DM封筒文面Test
         新しいデータで起動()
         文面を入れる("春の案内", "春の大売り出し", 20)
         文面を入れる("外れ", "はみ出す文", 5000)
+        '二つの登録が秒をまたぐと「外れ」が最新になり、知らせが答えの用意より先に出るので、「外れ」を古くしておく
+        実行("UPDATE DM用紙向きデータ SET 登録日時 = ? WHERE F_NAME = '外れ'", CStr(Now.AddDays(-1)))
         Dim F As 顧客_DM印刷 = 開く()
         マウス押す(F.Opt文面印刷, MouseButtons.Left)
         Dim 知らせ As Integer = 0
