@@ -397,6 +397,7 @@ ErrorHandler:
         cn = New OleDbConnection(GLV.CONS)
         cn.Open()
 
+        Try
         For i = 0 To 29
             BF = 商品ID2(i)
             If Trim(BF) <> "" Then
@@ -429,7 +430,9 @@ ErrorHandler:
             End If
         Next i
 
+        Finally
         cn.Close()
+        End Try
 
     End Sub
 
