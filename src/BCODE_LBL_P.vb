@@ -272,12 +272,15 @@ Partial Friend Class バーコードラベル作成_印刷
         Dim 識別コード As String = Lblバーコード.Text
         Dim C As OleDbConnection = New OleDbConnection(GLV.CONS)
         C.Open()
+        Try
         strSQL = "DELETE FROM バーコードラベル編集用TBL Where (バーコード >= ? AND バーコード <= ?) "
         Dim cmd As OleDbCommand = New OleDbCommand(strSQL, C)
         cmd.Parameters.Add("バーコード1", OleDbType.VarWChar).Value = If(GBコード1, "")
         cmd.Parameters.Add("バーコード2", OleDbType.VarWChar).Value = If(GBコード2, "")
         cmd.ExecuteNonQuery()
-        C.Close()
+        Finally
+            C.Close()
+        End Try
         ' After deleting, the form returns to new-entry mode with a print count of 1, and delete
         ' stays disabled until a label is selected again.
         Txt印刷枚数.Text = "1"
@@ -317,6 +320,7 @@ Partial Friend Class バーコードラベル作成_印刷
         Dim cmd As OleDbCommand
         Dim C As OleDbConnection = New OleDbConnection(GLV.CONS)
         C.Open()
+        Try
         Dim 登録済 As Short = 0
         Dim i As Short
         Dim WBコード As Integer
@@ -357,6 +361,9 @@ Partial Friend Class バーコードラベル作成_印刷
         ' including numbers skipped by collisions. Str() adds a leading space for positive
         ' numbers, and Val() reads it back unchanged.
         Call 各種設定値.各種設定値_書き替え("バーコードMAX", Str(WBコード))
+        Finally
+            C.Close()
+        End Try
     End Sub
 
     '***********************************************************************************************************************
@@ -398,6 +405,7 @@ Partial Friend Class バーコードラベル作成_印刷
         Dim cmd As OleDbCommand
         Dim C As OleDbConnection = New OleDbConnection(GLV.CONS)
         C.Open()
+        Try
 
         Dim BARADP As OleDbDataAdapter
         strSQL = "SELECT * FROM バーコードラベル編集用TBL " & _
@@ -440,7 +448,9 @@ Partial Friend Class バーコードラベル作成_印刷
             cmd.Parameters.Add("バーコード", OleDbType.VarWChar).Value = Bコード
             cmd.ExecuteNonQuery()
         Next
-        C.Close()
+        Finally
+            C.Close()
+        End Try
     End Sub
 
 End Class
