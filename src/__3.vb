@@ -1,6 +1,7 @@
 Partial Public Class 関数部0
     Private Shared ab As String
     Private Shared HelpProvider2 As HelpProvider
+    Private Shared ToolTip2 As ToolTip
     ''' <summary>
     ''' Searches slots 1 to KMAX, matching how PSub_科目データ読込み fills the arrays. A blank KC or no
     ''' match gives -1. A KMAX below 1 skips the loop and returns 0.
@@ -407,7 +408,7 @@ Partial Public Class 関数部0
             Funカナインデックス文字列点検 = 1
             Exit Function
         End If
-        For i = 1 To ML_LEN
+        For i = 1 To Len(ML)
             Char_Renamed = Mid(ML, i, 1)
             If Char_Renamed = " " Then
             Else
@@ -580,9 +581,9 @@ Partial Public Class 関数部0
         If WTAXKIJ = "切捨て" Then
             Return (Int(本体金額 * Z1))
         ElseIf WTAXKIJ = "四捨五入" Then
-            ' Math.Round with no mode rounds halves to even, so 12.5 becomes 12 and 13.5 becomes
+            ' Halves are rounded away from zero, so 12.5 becomes 13 and 13.5 becomes
             ' 14.
-            Return (System.Math.Round(本体金額 * Z1))
+            Return (System.Math.Round(本体金額 * Z1, System.MidpointRounding.AwayFromZero))
         ElseIf WTAXKIJ = "切上げ" Then
             Dim F01 As Single
             Dim F02 As Single
@@ -618,9 +619,9 @@ Partial Public Class 関数部0
         ElseIf WTAXKIJ = "四捨五入" Then
             Return System.Math.Round((税込金額 / (1 + 税率)))
         ElseIf WTAXKIJ = "切上げ" Then
-            ' Under 切上げ the quotient is rounded to one decimal first and then truncated, so
-            ' 1000.93 becomes 1000.9 and then 1000.
-            Return Int(System.Math.Round(税込金額 / (1 + 税率), 1))
+            ' Under 切上げ the quotient is truncated, so 1000.96 becomes 1000. It is first rounded to
+            ' six decimals, so 135 / 1.08 = 124.99999999999999 gives 125.
+            Return Int(System.Math.Round(税込金額 / (1 + 税率), 6))
         End If
     End Function
 
@@ -949,7 +950,10 @@ Partial Public Class 関数部0
     ''' Tooltips are set only when the text equals one of the account names for that 主処理.
     ''' </summary>
     Public Shared Sub TOOLTIP設定(ByVal L主処理 As String, ByVal TXT種別 As System.Windows.Forms.TextBox, ByVal TXT金額 As System.Windows.Forms.TextBox)
-        Dim TP As New ToolTip()
+        If ToolTip2 Is Nothing Then
+            ToolTip2 = New ToolTip()
+        End If
+        Dim TP As ToolTip = ToolTip2
         Select Case L主処理
             Case Is = "仕入"
                 If TXT種別.Text = fun科目名(CD現金ーーー) Then
@@ -1213,7 +1217,7 @@ Partial Public Class 関数部0
 
     ''' <summary>
     ''' Jet needs sole use of 財務.MDB, so the shared connection is closed before compacting and
-    ''' reopened only after the compacted copy has replaced the original. 財務_仮.mdb must not already
+    ''' reopened afterwards, whether or not compaction succeeds. 財務_仮.mdb must not already
     ''' exist, or CompactDatabase fails before anything is deleted.
     ''' </summary>
     Public Shared Sub 財務_MDBの最適化()
@@ -1223,15 +1227,18 @@ Partial Public Class 関数部0
         src = ""
         dest = ""
         Gダミー.DBBA閉じる()
-        src = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & GFD1 & "財務.MDB;"
-        ' Engine Type=5 writes the compacted copy in Jet 4 format.
-        dest = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & GFD1 & "財務_仮.mdb;Jet OLEDB:Engine Type=5;"
-        jro.CompactDatabase(src, dest)
-        ' The original is deleted only after CompactDatabase has returned, so a failed compaction
-        ' leaves 財務.MDB in place.
-        Kill(GFD1 & "財務.MDB")
-        Rename(GFD1 & "財務_仮.mdb", GFD1 & "財務.MDB")
-        Gダミー.DBBA開く()
+        Try
+            src = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & GFD1 & "財務.MDB;"
+            ' Engine Type=5 writes the compacted copy in Jet 4 format.
+            dest = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & GFD1 & "財務_仮.mdb;Jet OLEDB:Engine Type=5;"
+            jro.CompactDatabase(src, dest)
+            ' The original is deleted only after CompactDatabase has returned, so a failed compaction
+            ' leaves 財務.MDB in place.
+            Kill(GFD1 & "財務.MDB")
+            Rename(GFD1 & "財務_仮.mdb", GFD1 & "財務.MDB")
+        Finally
+            Gダミー.DBBA開く()
+        End Try
     End Sub
     ''' <summary>
     ''' Menus are disabled before the 補助処理 control is updated, because that update copies their
