@@ -80,6 +80,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         Dim cm3 As System.Data.OleDb.OleDbCommand
 
         cn3 = New System.Data.OleDb.OleDbConnection(書込先_CONS)
+        Try
         cn3.Open()
 
 		
@@ -123,7 +124,9 @@ Partial Public Class 顧客_封筒宛名位置編集
             End If
 
         Next iLoop
-        cn3.Close()
+        Finally
+            cn3.Close()
+        End Try
 
 
     End Sub
@@ -324,12 +327,17 @@ Partial Public Class 顧客_封筒宛名位置編集
 
         '画像の書き込み
         If PICImage(PO) Is Nothing Then
-            gr.DrawString("画像なし", New Font("ＭＳ Ｐゴシック", 12), Brushes.Blue, 70, 70)
+            Using fnt As New Font("ＭＳ Ｐゴシック", 12)
+                gr.DrawString("画像なし", fnt, Brushes.Blue, 70, 70)
+            End Using
         Else
             gr.DrawImage(PICImage(PO), X, Y, 描画横幅, 描画高さ)
         End If
 
+        gr.Dispose()
+        Dim 旧画像 As Image = Picture_SMN(PO).Image
         Picture_SMN(PO).Image = bm
+        If 旧画像 IsNot Nothing Then 旧画像.Dispose()
 
         
     End Sub
@@ -511,7 +519,9 @@ Partial Public Class 顧客_封筒宛名位置編集
 
         Try
             ' Image.FromFile keeps the file open for as long as the image is held in PICImage.
+            Dim 旧Image As Image = PICImage(画像_POS)
             PICImage(画像_POS) = Image.FromFile(FPATH)
+            If 旧Image IsNot Nothing Then 旧Image.Dispose()
 
         Catch ex As System.Exception
             MsgBox("利用できないデータです", MsgBoxStyle.Exclamation)
@@ -680,8 +690,8 @@ Partial Public Class 顧客_封筒宛名位置編集
 
 
 
-        WK_STRING1 = CSng(Val(Txtロゴ_X(Index).Text))
-        WK_STRING2 = CSng(Val(Txtロゴ_Y(Index).Text))
+        WK_STRING1 = CSng(IIf(Not IsNumeric(Txtロゴ_X(Index).Text), 0, Txtロゴ_X(Index).Text))
+        WK_STRING2 = CSng(IIf(Not IsNumeric(Txtロゴ_Y(Index).Text), 0, Txtロゴ_Y(Index).Text))
 
 
         Select Case KEYCODE
