@@ -128,6 +128,7 @@ Partial Public Class 顧客_DM印刷
 
     End Sub
 
+    Private MEM書体 As String = ""
     Private Sub Comb書体_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal E As System.EventArgs) Handles Comb書体.SelectedIndexChanged
         Dim H_xxx As Short
         Dim WK_x As String = ""
@@ -138,7 +139,8 @@ Partial Public Class 顧客_DM印刷
         Dim WK_hankaku As String = ""
         WK_hankaku = ""
         Dim WK_OK As Short
-        WK_MEM = WK_Kazu
+        If Comb書体.SelectedIndex < 0 Then Exit Sub
+        WK_MEM = MEM書体
         WK_Kazu = Me.Comb書体.Items(Comb書体.SelectedIndex)
         WK_OK = 0
         max = Len(WK_Kazu)
@@ -156,6 +158,8 @@ Partial Public Class 顧客_DM印刷
             MsgBox("日本語を指定して下さい", vbExclamation)
             WK_Kazu = WK_MEM
             Comb書体.Text = WK_Kazu
+        Else
+            MEM書体 = WK_Kazu
         End If
         ディスプレー再表示()
     End Sub
@@ -209,9 +213,9 @@ Partial Public Class 顧客_DM印刷
         If DS.Rows.Count = 0 Then
             Exit Sub
         End If
-        氏名 = DS.Rows(0).Item("氏名")
-        住所 = DS.Rows(0).Item("新住所")
-        郵便 = DS.Rows(0).Item("郵便番号")
+        氏名 = DS.Rows(0).Item("氏名").ToString()
+        住所 = DS.Rows(0).Item("新住所").ToString()
+        郵便 = DS.Rows(0).Item("郵便番号").ToString()
         郵便 = Microsoft.VisualBasic.Left(郵便, 3) & "-" & Microsoft.VisualBasic.Right(郵便, 4)
     End Sub
     ''' <summary>
@@ -243,7 +247,6 @@ Partial Public Class 顧客_DM印刷
             EMM.Graphics.TranslateTransform(-22, -20)
             EMM.Graphics.ScaleTransform(1.49, 1.49)
         ElseIf PLM = "画面" Then
-            GPX = Me.CreateGraphics
             BMP1 = New Bitmap(Picture1.Width, Picture1.Height)
             GPX = Graphics.FromImage(BMP1)
             GPX.Clear(Picture1.BackColor)
@@ -259,7 +262,11 @@ Partial Public Class 顧客_DM印刷
         Dim 段 As Short
         Dim 次値 As Integer
 
-        If 対象者MAX = 0 Then Exit Sub
+        If 対象者MAX = 0 Then
+            If GPX IsNot Nothing Then GPX.Dispose()
+            If BMP1 IsNot Nothing Then BMP1.Dispose()
+            Exit Sub
+        End If
         開始位置 = CType(Val(Txt現在頁.Text) - 1, Short)
         ' Minus one because K1 is incremented before use.
         K1 = FUN次開始値算出(開始位置, 対象者MAX) - 1
@@ -340,6 +347,7 @@ Partial Public Class 顧客_DM印刷
         Loop
         If PLM = "画面" Then
             Picture1.Image = BMP1
+            GPX.Dispose()
         Else
             ' Reached when the list runs out or after the single demo or preview sheet. Txt現在頁 is
             ' put back to the start page, which was advanced page by page.
@@ -555,6 +563,7 @@ Partial Public Class 顧客_DM印刷
             開始位置 = 20 * 縮小率5 * 3.78
             FNS1 = New Font(Comb書体.Text, 住所FNS * 縮小率5)
             縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 宛名1X, FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+            FNS1.Dispose()
             '二行目
             If Len(宛名1Y) >= 17 Then
                 宛名2 = Microsoft.VisualBasic.Right(宛名1Y, Len(宛名1Y) - 16)
@@ -563,15 +572,18 @@ Partial Public Class 顧客_DM印刷
                 開始位置 = 20 * 縮小率5 * 3.78
                 FNS1 = New Font(Comb書体.Text, 住所FNS * 縮小率5)
                 縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 宛名1Y, FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+                FNS1.Dispose()
                 開始X = 67 * 縮小率5 * 3.78
                 開始位置 = 20 * 縮小率5 * 3.78
                 FNS1 = New Font(Comb書体.Text, 住所FNS * 縮小率5)
                 縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 宛名2, FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+                FNS1.Dispose()
             Else
                 開始X = 73 * 縮小率5 * 3.78
                 開始位置 = 20 * 縮小率5 * 3.78
                 FNS1 = New Font(Comb書体.Text, 住所FNS * 縮小率5)
                 縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 宛名1Y, FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+                FNS1.Dispose()
 
             End If
         Else
@@ -579,6 +591,7 @@ Partial Public Class 顧客_DM印刷
             開始位置 = 20 * 縮小率5 * 3.78
             FNS1 = New Font(Comb書体.Text, 住所FNS * 縮小率5)
             縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 文字列, FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+            FNS1.Dispose()
         End If
         '-----------------------------------------------------------------位置調整---------------------
         If Len(氏名) >= 15 Then
@@ -589,15 +602,18 @@ Partial Public Class 顧客_DM印刷
             開始位置 = FUN葉書_縦書開始位置と文字サイズ(宛名1Y, 文字列SIZE) * 縮小率5
             FNS1 = New Font(Comb書体.Text, 文字列SIZE * 縮小率5)
             縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 宛名1X, FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+            FNS1.Dispose()
             開始X = 46 * 縮小率5 * 3.78
             FNS1 = New Font(Comb書体.Text, 文字列SIZE * 縮小率5)
             縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 宛名1Y, FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+            FNS1.Dispose()
         Else
             開始X = 56 * 縮小率5 * 3.78
             開始位置 = 80 * 縮小率5
             文字列SIZE = FUN葉書氏名文字列サイズ調整(氏名 & " 様")
             FNS1 = New Font(Comb書体.Text, 文字列SIZE * 縮小率5)
             縦書き印字SUB.縦書き印字("宛名", GPX, EMM, PLM, 開始X, 開始位置, 氏名 & " 様", FNS1, System.Drawing.Brushes.Black, Checkオール全角.Checked)
+            FNS1.Dispose()
         End If
         '-----------------------------------------------------------自社名印刷------------------------------
         If Check自社名印刷.CheckState = MSForms.CheckState.Checked Then
@@ -605,6 +621,7 @@ Partial Public Class 顧客_DM印刷
         End If
         If PLM = "画面" Then
             Picture文面内側.Image = BMP1
+            GPX.Dispose()
         End If
 
     End Sub
