@@ -284,7 +284,7 @@ Partial Public Class 顧客_DM文面編集
         ' Confirmation is asked only when saving under the unchanged name. A new name saves
         ' without asking.
         If 変更前FNAME = FN Then
-            MES = MsgBox("上書き保存します。　よろしいですか", vbQuestion + vbYesNo + vbCritical)
+            MES = MsgBox("上書き保存します。　よろしいですか", vbQuestion + vbYesNo)
             If MES = vbNo Then
                 Exit Sub
             End If
