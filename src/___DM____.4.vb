@@ -28,7 +28,7 @@ Partial Public Class 顧客_DM文面編集
             Txt共通文(POS).Text = IIf(IsDBNull(dt.Rows(I)("コメント")), "", dt.Rows(I)("コメント"))
             Txt_共通X(POS).Text = IIf(IsDBNull(dt.Rows(I)("POSX")), 0, dt.Rows(I)("POSX"))
             Txt_共通Y(POS).Text = IIf(IsDBNull(dt.Rows(I)("POSY")), 0, dt.Rows(I)("POSY"))
-            WK = dt.Rows(I)("サイズ")
+            WK = IIf(IsDBNull(dt.Rows(I)("サイズ")), "12", dt.Rows(I)("サイズ"))
             コンボボックスに追加(Combo共通文字サイズ(POS), WK)
             ' The size is added to the list first so the text matches an existing item.
             Combo共通文字サイズ(POS).Text = IIf(IsDBNull(WK), 12, WK)
@@ -71,6 +71,7 @@ Partial Public Class 顧客_DM文面編集
 
         Dim co As New OleDb.OleDbConnection(GLV.CONS)
         co.Open()
+        Try
         Dim I As Short
         ' One row is inserted for every slot, used or not.
         For I = 0 To 共通文数MAX
@@ -103,7 +104,9 @@ Partial Public Class 顧客_DM文面編集
             cmd.Parameters.AddWithValue("@文字向き", WK横縦)
             cmd.ExecuteNonQuery()
         Next
+        Finally
         co.Close()
+        End Try
     End Sub
 #End Region
 
@@ -191,6 +194,8 @@ Partial Public Class 顧客_DM文面編集
                         GR = Graphics.FromImage(Picture画像(POS).Image)
                         myMemoryImage = New Bitmap(IO.Path.Combine(GFD1, "ZUG", WKFNAME))
                         GR.DrawImage(myMemoryImage, 0, 0, Picture画像(POS).Width, Picture画像(POS).Height)
+                        GR.Dispose()
+                        myMemoryImage.Dispose()
 
                     Catch ex As Exception
                     End Try
@@ -285,6 +290,7 @@ Partial Public Class 顧客_DM文面編集
         End Try
         co = New OleDb.OleDbConnection(GLV.CONS)
         co.Open()
+        Try
 
         For I = 0 To 画像数MAX
 
@@ -320,7 +326,9 @@ Partial Public Class 顧客_DM文面編集
                 cmd.ExecuteNonQuery()
             End If
         Next
+        Finally
         co.Close()
+        End Try
     End Sub
 
     '****************************************************
@@ -488,12 +496,17 @@ Partial Public Class 顧客_DM文面編集
 
         If PICImage(PO) Is Nothing Then
             '  'UPGRADE_WARNING: オブジェクト GR.DrawString の方法 の問題を解決するには、新しいメソッド ハードコピーを使用してください。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"' をクリックしてください。
-            GR.DrawString("画像なし", New Font("ＭＳ Ｐゴシック", 12), Brushes.Blue, 70, 70)
+            Using FNT As New Font("ＭＳ Ｐゴシック", 12)
+                GR.DrawString("画像なし", FNT, Brushes.Blue, 70, 70)
+            End Using
         Else
             GR.DrawImage(PICImage(PO), space_wid, space_hgt, WK_WID, WK_HGT)
         End If
+        GR.Dispose()
         'UPGRADE_WARNING: PictureBox メソッド Picture1.Image.Picture に新しい動作が指定されました。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"' をクリックしてください。
+        Dim OLD_IMAGE As Image = Picture_SMN(PO).Image
         Picture_SMN(PO).Image = MEM_IMAGE
+        If OLD_IMAGE IsNot Nothing Then OLD_IMAGE.Dispose()
 
     End Sub
 #End Region
