@@ -33,13 +33,13 @@ Partial Public Class 顧客_DM文面編集
 		XPOS = X
 		YPOS = Y
 		
-		' An empty or zero size falls back to 200 before it goes to the sliders. A TrackBar
-		' rejects a Value outside Minimum..Maximum.
-		If Txtロゴ横幅(i).Text = "" Or Txtロゴ横幅(i).Text = "0" Then Txtロゴ横幅(i).Text = "200"
-		If Txtロゴ高さ(i).Text = "" Or Txtロゴ高さ(i).Text = "0" Then Txtロゴ高さ(i).Text = "200"
+		' An empty, zero or non-numeric size falls back to 200 before it goes to the sliders. A
+		' TrackBar rejects a Value outside Minimum..Maximum, so the value is kept within that range.
+		If Txtロゴ横幅(i).Text = "" Or Txtロゴ横幅(i).Text = "0" Or Not IsNumeric(Txtロゴ横幅(i).Text) Then Txtロゴ横幅(i).Text = "200"
+		If Txtロゴ高さ(i).Text = "" Or Txtロゴ高さ(i).Text = "0" Or Not IsNumeric(Txtロゴ高さ(i).Text) Then Txtロゴ高さ(i).Text = "200"
 		
-		Slider横幅(i).Value = CInt(Txtロゴ横幅(i).Text)
-		Slider高さ(i).Value = CInt(Txtロゴ高さ(i).Text)
+		Slider横幅(i).Value = CInt(Math.Max(Slider横幅(i).Minimum, Math.Min(Slider横幅(i).Maximum, CDbl(Txtロゴ横幅(i).Text))))
+		Slider高さ(i).Value = CInt(Math.Max(Slider高さ(i).Minimum, Math.Min(Slider高さ(i).Maximum, CDbl(Txtロゴ高さ(i).Text))))
 		Option画像SUB(i).Checked = True
 	End Sub
 
@@ -113,6 +113,7 @@ Partial Public Class 顧客_DM文面編集
 			Lbl取得先フォルダ(画像_POS).Text = ""
 			Picture画像(画像_POS).Image = Nothing
 			Picture_SMN(画像_POS).Image = Nothing
+			If PICImage(画像_POS) IsNot Nothing Then PICImage(画像_POS).Dispose()
 			PICImage(画像_POS) = Nothing
 		End If
 	End Sub
@@ -121,6 +122,7 @@ Partial Public Class 顧客_DM文面編集
 		Dim bmp As Bitmap
 		Dim gpx As Graphics
 		Dim スタッフ As String
+		Dim 旧画像 As Image = Nothing
 		
 		' The old path is kept so a failed load can put the label back.
 		MEMDAT = Lbl取得先フォルダ(画像_POS).Text
@@ -138,6 +140,7 @@ Partial Public Class 顧客_DM文面編集
 		Try
 			
 			' Image.FromFile keeps the file open for as long as the image lives.
+			旧画像 = PICImage(画像_POS)
 			PICImage(画像_POS) = Image.FromFile(スタッフ)
 			
 		Catch ex As Exception
@@ -155,6 +158,7 @@ Partial Public Class 顧客_DM文面編集
 		'縮小して描画（サイズを指定）
 		'Graphics.DrawImage Method (Image, Int32, Int32, Int32, Int32)
 		gpx.DrawImage(PICImage(画像_POS), 0, 0, Picture画像(画像_POS).Width, Picture画像(画像_POS).Height)
+		gpx.Dispose()
 		
 		Picture画像(画像_POS).Image = bmp
 		
@@ -172,6 +176,7 @@ Partial Public Class 顧客_DM文面編集
 		' MouseUp is reused with dummy arguments to pull the resized image back into the printable
 		' area.
 		Picture画像_MouseUp(Picture画像(画像_POS), New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 0, 0, 0, 0))
+		If 旧画像 IsNot Nothing Then 旧画像.Dispose()
 	End Sub
 	Private Sub Checkロゴ表示有無_CheckStateChanged(ByVal eventSender As System.Object, ByVal E As System.EventArgs)
 		Dim Index As Short = Array.IndexOf(Checkロゴ表示有無, eventSender)
