@@ -217,15 +217,20 @@ Partial Public Class 顧客_DM文面編集
                 Picture挨拶文(MAXROW_0).Visible = True
                 Dim g1 As Graphics
                 Dim f1 As Font
+                Dim oldImage As Image
                 ' The bitmap takes the box's current size. The box is then resized to the measured
                 ' text, and the image is not recreated.
+                oldImage = Picture挨拶文(MAXROW_0).Image
                 Picture挨拶文(MAXROW_0).Image = New Bitmap(Picture挨拶文(MAXROW_0).Size.Width, Picture挨拶文(MAXROW_0).Size.Height)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 g1 = System.Drawing.Graphics.FromImage(Picture挨拶文(MAXROW_0).Image)
                 f1 = New Font("ＭＳ Ｐゴシック", 14)
                 g1.DrawString(Txt挨拶文(MAXROW_0).Text, f1, System.Drawing.Brushes.Blue, 10, 10)
                 Picture挨拶文(MAXROW_0).Width = g1.MeasureString(Txt挨拶文(MAXROW_0).Text, Me.Font).Width
                 Picture挨拶文(MAXROW_0).Height = g1.MeasureString(Txt挨拶文(MAXROW_0).Text, Me.Font).Height
                 g1.DrawString(Txt挨拶文(MAXROW_0).Text, f1, System.Drawing.Brushes.Blue, 10, 10)
+                g1.Dispose()
+                f1.Dispose()
             End If
         Next MAXROW_0
     End Sub
