@@ -27,6 +27,7 @@ Partial Public Class 顧客_DM文面編集
                 Picture共通文(I2).Left = VB.Val(Txt_共通X(I2).Text) * 縮小率
                 Picture共通文(I2).Top = VB.Val(Txt_共通Y(I2).Text) * 縮小率
 
+                BRUSH.Dispose()
                 BRUSH = New System.Drawing.SolidBrush(Pict共通文カラー(I2).BackColor)
 
                 ' Example: size 12 at 縮小率 3.78 gives 12, so the on-screen size follows the zoom.
@@ -50,9 +51,12 @@ Partial Public Class 顧客_DM文面編集
                         Picture共通文(I2).Width = Grp.MeasureString(Txt共通文(I2).Text, hFont).Width
                         Picture共通文(I2).Height = Grp.MeasureString(Txt共通文(I2).Text, hFont).Height
                         Picture共通文(I2).Image = New System.Drawing.Bitmap(Picture共通文(I2).Size.Width, Picture共通文(I2).Size.Height)
+                        Grp.Dispose()
                         Grp = System.Drawing.Graphics.FromImage(Picture共通文(I2).Image)
                         Grp.Clear(Picture共通文(I2).BackColor)
                         Grp.DrawString(Txt共通文(I2).Text, hFont, BRUSH, 0.0!, 0.0!)
+                        Grp.Dispose()
+                        hFont.Dispose()
                     End If
                 Else   '縦書動作
 
@@ -76,12 +80,16 @@ Partial Public Class 顧客_DM文面編集
                         Picture共通文(I2).Height = Grp.MeasureString(Txt共通文(I2).Text, hFont).Width
                         Picture共通文(I2).Width = Grp.MeasureString(Txt共通文(I2).Text, hFont).Height
                         Picture共通文(I2).Image = New System.Drawing.Bitmap(Picture共通文(I2).Size.Width, Picture共通文(I2).Size.Height)
+                        Grp.Dispose()
                         Grp = System.Drawing.Graphics.FromImage(Picture共通文(I2).Image)
                         Grp.Clear(Picture共通文(I2).BackColor)
 
+                        hFont.Dispose()
                         hFont = New System.Drawing.Font(FONT_NAME, PSIZE, System.Drawing.FontStyle.Regular)
 
                         縦書き印字SUB.縦書き印字("編集", Grp, Nothing, "画面", 0, 0, Txt共通文(I2).Text, hFont, BRUSH, False)
+                        Grp.Dispose()
+                        hFont.Dispose()
                     End If
                 End If
             Else
@@ -95,6 +103,7 @@ Partial Public Class 顧客_DM文面編集
                 Picture個別文(I1).Left = VB.Val(Txt_個別X(I1).Text) * 縮小率
                 Picture個別文(I1).Top = VB.Val(Txt_個別Y(I1).Text) * 縮小率
 
+                BRUSH.Dispose()
                 BRUSH = New System.Drawing.SolidBrush(Pict個別文カラー(I1).BackColor)
 
                 PSIZE = VB.Val(Combo個別文字サイズ(I1).Text) * 縮小率 / 3.78
@@ -113,9 +122,12 @@ Partial Public Class 顧客_DM文面編集
                         Picture個別文(I1).Width = Grp.MeasureString(Txt個別文章(I1).Text, hFont).Width
                         Picture個別文(I1).Height = Grp.MeasureString(Txt個別文章(I1).Text, hFont).Height
                         Picture個別文(I1).Image = New System.Drawing.Bitmap(Picture個別文(I1).Size.Width, Picture個別文(I1).Size.Height)
+                        Grp.Dispose()
                         Grp = System.Drawing.Graphics.FromImage(Picture個別文(I1).Image)
                         Grp.Clear(Picture個別文(I1).BackColor)
                         Grp.DrawString(Txt個別文章(I1).Text, hFont, BRUSH, 0.0!, 0.0!)
+                        Grp.Dispose()
+                        hFont.Dispose()
                     End If
                 Else   '縦書動作
 
@@ -134,11 +146,15 @@ Partial Public Class 顧客_DM文面編集
                         Picture個別文(I1).Width = Grp.MeasureString(Txt個別文章(I1).Text, hFont).Height
                         Picture個別文(I1).Image = New System.Drawing.Bitmap(Picture個別文(I1).Size.Width, Picture個別文(I1).Size.Height)
 
+                        Grp.Dispose()
                         Grp = System.Drawing.Graphics.FromImage(Picture個別文(I1).Image)
                         Grp.Clear(Picture個別文(I1).BackColor)
 
+                        hFont.Dispose()
                         hFont = New System.Drawing.Font(FONT_NAME, PSIZE, System.Drawing.FontStyle.Regular)
                         縦書き印字SUB.縦書き印字("編集", Grp, Nothing, "画面", 0, 0, Txt個別文章(I1).Text, hFont, BRUSH, False)
+                        Grp.Dispose()
+                        hFont.Dispose()
                     End If
                 End If
                 ' A paired common text is moved to sit right after this individual text. When
@@ -173,6 +189,7 @@ Partial Public Class 顧客_DM文面編集
                     Picture挨拶文(I1).Top = VB.Val(Txt挨拶_Y(I1).Text) * 縮小率
                     Picture挨拶文(I1).Left = VB.Val(Txt挨拶_X(I1).Text) * 縮小率
 
+                    BRUSH.Dispose()
                     BRUSH = New System.Drawing.SolidBrush(Picture挨拶文色(I1).BackColor)
 
                     PSIZE = VB.Val(Combo挨拶文字サイズ(I1).Text) * 縮小率 / 3.78
@@ -188,10 +205,13 @@ Partial Public Class 顧客_DM文面編集
                     Picture挨拶文(I1).Height = Grp.MeasureString(Txt挨拶文(I1).Text, hFont).Height
                     Picture挨拶文(I1).Image = New System.Drawing.Bitmap(Picture挨拶文(I1).Size.Width, Picture挨拶文(I1).Size.Height)
 
+                    Grp.Dispose()
                     Grp = System.Drawing.Graphics.FromImage(Picture挨拶文(I1).Image)
                     Grp.Clear(Picture挨拶文(I1).BackColor)
 
                     Grp.DrawString(Txt挨拶文(I1).Text, hFont, BRUSH, 0.0!, 0.0!)
+                    Grp.Dispose()
+                    hFont.Dispose()
 
                 End If
 
@@ -220,6 +240,7 @@ Partial Public Class 顧客_DM文面編集
                 Picture画像(I1).Visible = False
             End If
         Next I1
+        BRUSH.Dispose()
     End Sub
 
     Function FUNフォントサイズ(ByRef DA As Single) As Single
@@ -334,7 +355,7 @@ Partial Public Class 顧客_DM文面編集
         If Combo縮小率.Text = "用紙幅基準" Then
             縮小率 = FUN頁幅基準()
         Else
-            If Combo縮小率.Text = "全体表示" Then
+            If Combo縮小率.Text = "全体表示" OrElse IsNumeric(Combo縮小率.Text) = False Then
                 縮小率 = FUN全体表示()
             Else
                 縮小率 = Combo縮小率.Text * 0.0378
@@ -403,9 +424,9 @@ Partial Public Class 顧客_DM文面編集
             Label24.BackColor = System.Drawing.ColorTranslator.FromOle(8454016)
         End If
 
-        ' Only 全体表示 depends on the frame size, which the resize above may have changed, so only
+        ' Only 全体表示 and 用紙幅基準 depend on the frame size, which the resize above may have changed, so only
         ' then is the zoom recomputed.
-        If Me.Combo縮小率.Text = "全体表示" Then
+        If Me.Combo縮小率.Text = "全体表示" OrElse Me.Combo縮小率.Text = "用紙幅基準" Then
             Call Combo縮小率_SelectedIndexChanged(Me.Combo縮小率, New System.EventArgs())
         End If
 
