@@ -270,8 +270,8 @@ Partial Public Class 顧客_封筒宛名位置編集
 
         If SAKI_ZUG = "キャンセル" Then Exit Sub '2023/02/25
         cons = SAKI_ZUG
-        cons = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & cons & "封筒宛名用データ.mdb"
-        If File.Exists(SAKI_ZUG & "封筒宛名用データ.mdb") = False Then
+        cons = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(cons, "封筒宛名用データ.mdb")
+        If File.Exists(Path.Combine(SAKI_ZUG, "封筒宛名用データ.mdb")) = False Then
             MsgBox("指定されたフォルダーには 封筒宛名用ファイル [ 封筒宛名用データ.mdb ] が ありません", MsgBoxStyle.Exclamation)
             Exit Sub  '2023/02/25
         End If
