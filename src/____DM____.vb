@@ -229,6 +229,7 @@ Partial Public Class 顧客_DM文面編集
 
         ' 個別文面の保存処理
         リンク用CONS.Open()
+        Try
         For Index = 0 To 9
             Dim MENO As String
             Dim Txt_個別X2 As String
@@ -267,7 +268,9 @@ Partial Public Class 顧客_DM文面編集
             リンク用CMD.ExecuteNonQuery()
 
         Next
-        リンク用CONS.Close()
+        Finally
+            リンク用CONS.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' The loops include 共通文数MAX and 画像数MAX, so those arrays need MAX+1 elements. Individual rows
