@@ -499,6 +499,7 @@ LOOP5:
 
 
         Call CONSR.Open()
+        Try
 
         If Optリスト_DM用.Checked = True Then
             ' No WHERE clause: every row of the list is flipped. 0 becomes 1 and any other value
@@ -510,7 +511,9 @@ LOOP5:
         Dim myCommand As OleDbCommand
         myCommand = New OleDbCommand(SQL, CONSR)
         myCommand.ExecuteNonQuery()
-        CONSR.Close()
+        Finally
+            CONSR.Close()
+        End Try
 
         ' Reloads the flipped list. A stop flag of 1 closes the form and clears the flag.
         Call 対象者コード読込み(Comb抽出済み名簿.Text)
