@@ -277,7 +277,7 @@ Partial Friend Class 予定お知らせ
 		If e.Button = System.Windows.Forms.MouseButtons.Left Then
 			' Only a left click asks for confirmation and checks the printer. Any other button
 			' goes straight to the preview.
-			BUF = MsgBox("本日の予定一覧を印刷します。", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical)
+			BUF = MsgBox("本日の予定一覧を印刷します。", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
 			If BUF = MsgBoxResult.No Then Exit Sub
 			
 		End If
@@ -321,6 +321,8 @@ Partial Friend Class 予定お知らせ
         YP = YP + 2
 		If 未処理予定FLAG <> "印刷完了" Then Call 未処理予定印刷(EMM, YP, FNT)
 		If 明後日予定FLAG_A <> "印刷完了" Then Call 明後日の予定印刷(EMM, YP, FNT)
+		PEN1.Dispose()
+		FNT.Dispose()
 		
 	End Sub
 	
@@ -340,6 +342,7 @@ Partial Friend Class 予定お知らせ
 		Dim SQL分 As String
 		
 		Dim 対象ー月 As String
+		Dim 毎月件数 As Integer
 		
 		
 		'31日の場合は、１日を見る
@@ -355,6 +358,7 @@ Partial Friend Class 予定お知らせ
 		DB_テーブル.Clear()
 		
 		DB_アダプタ.Fill(DB_テーブル)
+		毎月件数 = DB_テーブル.Rows.Count
 		
 		If 頁NO < 2 Then
 			I_開始行 = 0
@@ -391,7 +395,7 @@ Partial Friend Class 予定お知らせ
 		
 		DB_アダプタ.Fill(DB_テーブル)
 		
-		For PROGRESS0 = I_開始行 To DB_テーブル.Rows.Count - 1
+		For PROGRESS0 = Math.Max(I_開始行 - 毎月件数, 0) To DB_テーブル.Rows.Count - 1
 			YP = YP + 2
 			BUF分 = DB_テーブル.Rows(PROGRESS0).Item("開始時刻")
             Call 一行印字(EMM, YP, BUF分, DB_テーブル.Rows(PROGRESS0).Item("用件内訳"), FNT)
@@ -399,7 +403,7 @@ Partial Friend Class 予定お知らせ
 			
 			If YP > 改頁位置 Then
 				通常予定FLAG = "途中"
-				I_開始行 = PROGRESS0 + 1
+				I_開始行 = 毎月件数 + PROGRESS0 + 1
 				EMM.HasMorePages = True
                 Exit Sub
 			End If
@@ -554,7 +558,7 @@ Partial Friend Class 予定お知らせ
 	
 	Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
 		' Past the deadline this behaves like OK, so ticked items are still recorded.
-		If TI - DateAndTime.Timer < 0 Then
+		If TI - DateAndTime.Timer < 0 Or (TI > 86400 And DateAndTime.Timer < 43200 And TI - 86400 - DateAndTime.Timer < 0) Then
 			Call ComOK_Click(ComOK, New System.EventArgs())
 		End If
 	End Sub
