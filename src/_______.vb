@@ -82,14 +82,14 @@ Friend Class カレンダー表示
 
         ElseIf KeyCode = &H21 Then
             年 = 年 - 1
-            If 年 < 1000 Or 年 > 4000 Then
+            If 年 < 1000 Or 年 > 4000 Or 月 < 1 Or 月 > 12 Then
                 BEEP警告音()
                 Exit Sub
             End If
 
         ElseIf KeyCode = &H22 Then
             年 = 年 + 1
-            If 年 < 1000 Or 年 > 4000 Then
+            If 年 < 1000 Or 年 > 4000 Or 月 < 1 Or 月 > 12 Then
                 BEEP警告音()
                 Exit Sub
             End If
@@ -200,10 +200,13 @@ Friend Class カレンダー表示
         For i = 1 To 42
 
             myBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+            If Picture日付(i).Image IsNot Nothing Then Picture日付(i).Image.Dispose()
             Picture日付(i).Image = New System.Drawing.Bitmap(Picture日付(i).Size.Width, Picture日付(i).Size.Height)
 
             Gra = System.Drawing.Graphics.FromImage(Picture日付(i).Image)
             Gra.DrawString("", myFont, myBrush, 0, 0)
+            Gra.Dispose()
+            myBrush.Dispose()
         Next
 
         月初 = CDate(Txt年度入力.Text & "/" & Txt月入力.Text & "/01")
@@ -232,12 +235,15 @@ Friend Class カレンダー表示
                 myBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
             End If
 
+            If Picture日付(i).Image IsNot Nothing Then Picture日付(i).Image.Dispose()
             Picture日付(i).Image = New System.Drawing.Bitmap(Picture日付(i).Size.Width, Picture日付(i).Size.Height)
             Gra = System.Drawing.Graphics.FromImage(Picture日付(i).Image)
             Gra.Clear(Picture日付(i).BackColor)
 
             ' {0,2} pads single digits to width 2 so day numbers line up on the right.
             Gra.DrawString(String.Format("{0,2}", 初日), myFont, myBrush, 4, 10)
+            Gra.Dispose()
+            myBrush.Dispose()
 
             c = c + 1
             If c > 7 Then c = 1
