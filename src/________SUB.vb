@@ -380,6 +380,7 @@ FIN:    Return 目的
         Dim OLeCON As OleDb.OleDbConnection
         OLeCON = New OleDb.OleDbConnection(CONS)
         OLeCON.Open()
+        Try
         SQL文 = "DELETE * FROM  活動情報 WHERE 仕訳番号=?"
         OLecmd = New OleDb.OleDbCommand(SQL文, OLeCON)
         OLecmd.Parameters.AddWithValue("?", If(仕訳ID, ""))
@@ -388,7 +389,9 @@ FIN:    Return 目的
         OLecmd = New OleDb.OleDbCommand(SQL文, OLeCON)
         OLecmd.Parameters.AddWithValue("?", If(仕訳ID, ""))
         OLecmd.ExecuteNonQuery()
+        Finally
         OLeCON.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Each statement runs on its own with no transaction. A failure partway leaves the earlier
@@ -400,6 +403,7 @@ FIN:    Return 目的
         Dim OLeCON As OleDb.OleDbConnection
         OLeCON = New OleDb.OleDbConnection(CONS)
         OLeCON.Open()
+        Try
         ' The barcode labels are kept. Their link to this voucher is reset to a single space so
         ' the labels become available again.
         SQL文 = "UPDATE バーコードラベル通常TBL Set 販売時仕訳ID = ' ' Where 販売時仕訳ID =?;"
@@ -449,7 +453,9 @@ FIN:    Return 目的
         OLecmd = New OleDb.OleDbCommand(SQL文, OLeCON)
         OLecmd.Parameters.AddWithValue("?", If(仕訳ID, ""))
         OLecmd.ExecuteNonQuery()
+        Finally
         OLeCON.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' The source table depends on the mode. Estimates and provisional delivery notes are keyed by
@@ -485,6 +491,7 @@ FIN:    Return 目的
 
         OLeCON = New OleDb.OleDbConnection(CONS)
         OLeCON.Open()
+        Try
         ' Rows are appended to 商品内訳メモ仮 and nothing is cleared first. Any rows already there remain
         ' alongside the copied ones.
         For Row = 0 To OleDT.Rows.Count - 1
@@ -505,6 +512,8 @@ FIN:    Return 目的
         Next
 
 
+        Finally
         OLeCON.Close()
+        End Try
     End Sub
 End Class
