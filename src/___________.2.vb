@@ -396,7 +396,7 @@ Partial Class 顧客_封筒宛名位置編集
                 If File.Exists(GFD1 & "ZUG\" & KF) Then
                     Dim fi As FileInfo
                     fi = New FileInfo(Lbl取得先フォルダ(NOW_N1).Text)
-                    Dim D1 As Single
+                    Dim D1 As Long
                     Dim D2 As Long
                     D1 = fi.Length
                     fi = New FileInfo(GFD1 & "ZUG\" & KF)
@@ -446,6 +446,7 @@ Partial Class 顧客_封筒宛名位置編集
         Dim ole_cnn1 As System.Data.OleDb.OleDbConnection
         ole_cnn1 = New System.Data.OleDb.OleDbConnection(書込先_CONS)
         ole_cnn1.Open()
+        Try
         Dim ole_cmd1 As System.Data.OleDb.OleDbCommand
         Dim strSQL0, strSQL1, strSQL2 As String
         strSQL0 = "DELETE * FROM  封筒向きデータ WHERE 封筒タイプ = ?;"
@@ -463,7 +464,9 @@ Partial Class 顧客_封筒宛名位置編集
         ole_cmd1 = New System.Data.OleDb.OleDbCommand(strSQL2, ole_cnn1)
         ole_cmd1.Parameters.AddWithValue("@F_NAME", If(封筒形状NAME, ""))
         ole_cmd1.ExecuteNonQuery()
+        Finally
         ole_cnn1.Close()
+        End Try
 
     End Sub
 
