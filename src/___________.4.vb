@@ -17,6 +17,7 @@ Partial Public Class 顧客_封筒宛名位置編集
 
         OLDB_CON1 = New OleDbConnection(書込先_CONS)
         OLDB_CON1.Open()
+        Try
 
         ' Each column is a separate UPDATE on the same open connection. If no row has this 封筒タイプ,
         ' nothing changes. The parameter order must be the SET value first, then the WHERE key.
@@ -50,7 +51,9 @@ Partial Public Class 顧客_封筒宛名位置編集
         OLDB_CMD.Parameters.AddWithValue("?", If(封筒形状NAME, ""))
         OLDB_CMD.ExecuteNonQuery()
 
-        OLDB_CON1.Close()
+        Finally
+            OLDB_CON1.Close()
+        End Try
     End Sub
 
     Public Sub 封筒_宛名位置など_初期値で書込み(ByVal 封筒形状NAME As String, ByVal G As Graphics, ByVal DD() As 顧客_DM印刷.封筒宛名, ByVal 幅 As Single, ByVal 高さ As Single, ByVal 書体 As String)
@@ -83,6 +86,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         宛名文の大きさ(1) = 幅 * 0.3
         FNT_SIZE(1) = New Font(書体, 宛名文の大きさ(1))
         中央合わせ(1) = ((G.MeasureString("あ", FNT_SIZE(1)).Width) / 2)
+        FNT_SIZE(0).Dispose() : FNT_SIZE(1).Dispose()
 
         DD(0).サイズ = 宛名文の大きさ(0)
         DD(1).サイズ = 宛名文の大きさ(1)
@@ -126,6 +130,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         Next
 
         OLDB_CON1.Open()
+        Try
 
         ' Every value passes through a String variable, so numbers are sent as text. Nothing
         ' becomes an empty string.
@@ -148,9 +153,12 @@ Partial Public Class 顧客_封筒宛名位置編集
             Next
             OLDB_CMD.ExecuteNonQuery()
         Next
-        OLDB_CON1.Close()
+        Finally
+            OLDB_CON1.Close()
+        End Try
 
         OLDB_CON1.Open()
+        Try
 
         FF = 封筒形状NAME
         ' These are the defaults for a new envelope type. 領域 100 means 封筒領域境界線 draws no line.
@@ -178,7 +186,9 @@ Partial Public Class 顧客_封筒宛名位置編集
         Next
         OLDB_CMD.ExecuteNonQuery()
 
-        OLDB_CON1.Close()
+        Finally
+            OLDB_CON1.Close()
+        End Try
     End Sub
 
     Public Sub 初期値設定()
@@ -239,21 +249,23 @@ Partial Public Class 顧客_封筒宛名位置編集
                     If Txt宛名文(E).Text = "" Then GoTo JumpX0
                     ' The 1x1 bitmap only supplies a Graphics for measuring. The box has to be
                     ' resized before the real bitmap is created at that size.
-                    Me.Picture宛名文(E).Image = New Bitmap(1, 1)
+                    Call 画像差替え(Me.Picture宛名文(E), New Bitmap(1, 1))
                     G1 = Graphics.FromImage(Me.Picture宛名文(E).Image)
                     FNT_SIZE = New Font(FNAME, FSIZE)
                     Me.Picture宛名文(E).Width = G1.MeasureString(Txt宛名文(E).Text, FNT_SIZE).Width
                     Me.Picture宛名文(E).Height = G1.MeasureString(Txt宛名文(E).Text, FNT_SIZE).Height
-                    Me.Picture宛名文(E).Image = New Bitmap(Me.Picture宛名文(E).Size.Width, Me.Picture宛名文(E).Size.Height)
+                    G1.Dispose()
+                    Call 画像差替え(Me.Picture宛名文(E), New Bitmap(Me.Picture宛名文(E).Size.Width, Me.Picture宛名文(E).Size.Height))
                     G1 = Graphics.FromImage(Me.Picture宛名文(E).Image)
                     G1.Clear(Picture宛名文(E).BackColor)
                     G1.DrawString(Txt宛名文(E).Text, FNT_SIZE, Brush_COLOR, 0, 0)
+                    G1.Dispose() : FNT_SIZE.Dispose()
                 Else
 JumpX0:
                     If Txt宛名文(E).Text = "" Then GoTo JumpX1
                     SF = Nothing
                     SF = New StringFormat(StringFormatFlags.DirectionVertical)
-                    Me.Picture宛名文(E).Image = New Bitmap(1, 1)
+                    Call 画像差替え(Me.Picture宛名文(E), New Bitmap(1, 1))
                     G1 = Graphics.FromImage(Me.Picture宛名文(E).Image)
                     ' The "@" face measures the text as a vertical run, so the measured width
                     ' becomes the height and the measured height becomes the width. The plain face
@@ -261,16 +273,19 @@ JumpX0:
                     FNT_SIZE = New Font("@" & FNAME, FSIZE)
                     Me.Picture宛名文(E).Height = G1.MeasureString(Txt宛名文(E).Text, FNT_SIZE).Width
                     Me.Picture宛名文(E).Width = G1.MeasureString(Txt宛名文(E).Text, FNT_SIZE).Height
-                    Me.Picture宛名文(E).Image = New Bitmap(Me.Picture宛名文(E).Size.Width, Me.Picture宛名文(E).Size.Height)
+                    G1.Dispose() : FNT_SIZE.Dispose()
+                    Call 画像差替え(Me.Picture宛名文(E), New Bitmap(Me.Picture宛名文(E).Size.Width, Me.Picture宛名文(E).Size.Height))
                     G1 = Graphics.FromImage(Me.Picture宛名文(E).Image)
                     G1.Clear(Picture宛名文(E).BackColor)
                     FNT_SIZE = New Font(FNAME, FSIZE)
                     Call 縦書き印字SUB.縦書き印字("編集", G1, Nothing, "画面", 0, 0, Txt宛名文(E).Text, FNT_SIZE, Brush_COLOR, False)
+                    G1.Dispose() : FNT_SIZE.Dispose()
                 End If
             Else
                 Picture宛名文(E).Visible = False
             End If
 JumpX1:
+            If Brush_COLOR IsNot Nothing Then Brush_COLOR.Dispose() : Brush_COLOR = Nothing
         Next
 
         ' The postal code is drawn only once a scale has been set.
@@ -299,6 +314,12 @@ JumpX1:
             End If
         Next
         Call 封筒領域境界線()
+    End Sub
+
+    Private Sub 画像差替え(ByVal PB As PictureBox, ByVal IMG As Image)
+        Dim OLD As Image = PB.Image
+        PB.Image = IMG
+        If OLD IsNot Nothing Then OLD.Dispose()
     End Sub
 
     ''' <summary>
