@@ -306,6 +306,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         ' The bitmap takes the box's current size, so it must be created after the two size
         ' assignments above.
         MyBitmap = New Bitmap(Picture郵便番号.Width, Picture郵便番号.Height)           '描画先とするImageオブジェクトを作成する
+        GP2.Dispose()
         GP2 = Graphics.FromImage(MyBitmap)                                                 'ImageオブジェクトのGraphicsオブジェクトを作成する
 
         GP2.Clear(Picture郵便番号.BackColor)
@@ -375,12 +376,17 @@ Partial Public Class 顧客_封筒宛名位置編集
                     PNT1 = New Point(WHOSEI - (LLL * 0.3), HOSEI + HHH)                     '描画位置設定
                     PNT2 = New Point((WHOSEI - (LLL * 0.5)) + (8 * LLL * 0.07), HOSEI + HHH) '描画位置設定
                     GP2.DrawLine(BLACK_PEN, PNT1, PNT2)                                      '線を描画（赤色）
+                    BLACK_PEN.Dispose()
                 End If
         Next NNN
 
     ' Handing the bitmap to Image keeps the drawing after the box repaints, which drawing through
     ' CreateGraphics would not.
+    If Picture郵便番号.Image IsNot Nothing Then Picture郵便番号.Image.Dispose()
     Picture郵便番号.Image = MyBitmap
+    GP2.Dispose()
+    FNT.Dispose()
+    BLACK_BRUSH.Dispose()
 
     End Sub
 
@@ -419,6 +425,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         If PLM = "画面" Then
             GP.DrawRectangle(PEN3, RECT1)
         End If
+        PEN3.Dispose()
 
     End Sub
 
@@ -431,6 +438,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         SQLSTR = ""
         CN2 = New System.Data.OleDb.OleDbConnection(GLV.CONS)
         CN2.Open()
+        Try
 
         SQLSTR = "CREATE TABLE 封筒向きデータ( 封筒タイプ STRING(100), 封筒向き STRING(10), " _
          & "左右調整値 SHORT, 上下調整値 SHORT, 番号枠有無 SHORT, 領域 SHORT, 線有無 SHORT, 宛名外印字 SHORT, オール全角 SHORT, 登録日時 DATE )"
@@ -450,7 +458,9 @@ Partial Public Class 顧客_封筒宛名位置編集
         ACS1 = New System.Data.OleDb.OleDbCommand(SQLSTR, CN2)
         ACS1.ExecuteNonQuery()
 
+        Finally
         CN2.Close()
+        End Try
 
     End Sub
 
