@@ -177,7 +177,7 @@ Partial Friend Class バーコードラベル作成_印刷
 
     Private Sub TXT売単価_Leave(ByVal eventSender As System.Object, ByVal E As System.EventArgs) Handles TXT売単価.Leave
 
-        TXT売単価.Text = String.Format("{0:#,#}", TXT売単価.Text)
+        TXT売単価.Text = String.Format("{0:#,#}", Funコンマ抜き金額(TXT売単価.Text))
 
     End Sub
 
@@ -199,7 +199,7 @@ Partial Friend Class バーコードラベル作成_印刷
     End Sub
 
     Private Sub Txt税込売価_Leave(ByVal eventSender As System.Object, ByVal E As System.EventArgs) Handles Txt税込売価.Leave
-        Txt税込売価.Text = String.Format("{0:#,#}", Txt税込売価.Text)
+        Txt税込売価.Text = String.Format("{0:#,#}", Funコンマ抜き金額(Txt税込売価.Text))
     End Sub
 	
 	Private Sub Txt税率_Enter(ByVal eventSender As System.Object, ByVal E As System.EventArgs) Handles Txt税率.Enter
@@ -665,8 +665,8 @@ Partial Friend Class バーコードラベル作成_印刷
         Dim WIDTHP As Single
         Dim HEIGHTP As Single
 		
-        ' Slot 0 is unused. Codes fill slots 1 to 1000 in barcode order, so at most 1000 rows fit.
-        Dim コード表(1000) As String
+        ' Slot 0 is unused. Codes fill slots 1 to the row count in barcode order.
+        Dim コード表() As String
 		
         Dim 一時たし As Single 'Y独自
         Dim 一時かけ As Short 'Y独自
@@ -684,6 +684,7 @@ Partial Friend Class バーコードラベル作成_印刷
 		
         テーブルレコード数 = 0
 		
+        ReDim コード表(XLDT.Rows.Count)
         For IX = 0 To XLDT.Rows.Count - 1
             読込みコード = XLDT.Rows(IX).Item("バーコード")
             テーブルレコード数 = テーブルレコード数 + 1
@@ -710,7 +711,7 @@ Partial Friend Class バーコードラベル作成_印刷
                     If YP > TOPP And YP < TOPP + HEIGHTP Then
                         Call BEEP警告音()
                         一時かけ = 最大 * (CDbl(Txt現在頁.Text) - 1)
-                        抽出コード = コード表(テーブルレコード数 + 一時かけ)
+                        If テーブルレコード数 + 一時かけ <= UBound(コード表) Then 抽出コード = コード表(テーブルレコード数 + 一時かけ)
                         ' Cell n on page p is code n + 最大 × (p − 1). With 4 columns, 6 rows and
                         ' page 2, row 3 column 2 is cell 10, which gives code 34.
                         Return 抽出コード
