@@ -54,7 +54,7 @@ Partial Public Class 顧客_DM印刷
         msg = "［ " & ファイル名 & " ］を 削除します" + vbCr & vbCr
         msg = msg & "よろしいですか"
 
-        Response = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical)
+        Response = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo)
         If Response = MsgBoxResult.No Then Exit Sub
 
         '　DELETE FROM フアイル名テーブル　テーブル　WHERE フアイル名　=　削除済みFile名

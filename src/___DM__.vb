@@ -24,7 +24,7 @@ Partial Public Class 顧客_DM印刷
             W_MSG &= "デモ用モードでは 一頁目のみ 印刷出来ます。" & vbCr & vbCr
             W_MSG &= "( ２頁目以降を 印刷するには ライセンスキィーを取得して下さい )" & vbCr & vbCr
             W_MSG &= "印刷しますか"
-            W_input = MsgBox(W_MSG, vbYesNo + vbCritical + vbQuestion)
+            W_input = MsgBox(W_MSG, vbYesNo + vbQuestion)
             If W_input = vbNo Then
                 Exit Sub
             End If
@@ -100,7 +100,7 @@ Partial Public Class 顧客_DM印刷
             W_MSG = "[ " & PL_title & " ]を" & vbCr & vbCr
             W_MSG &= "[ " & Txt現在頁.Text & " ] 番目から" & vbCr & vbCr
             W_MSG &= "印刷します "
-            W_input = MsgBox(W_MSG, vbYesNo + vbCritical + vbQuestion)
+            W_input = MsgBox(W_MSG, vbYesNo + vbQuestion)
             If W_input = vbNo Then
                 Exit Sub
             End If

@@ -152,7 +152,7 @@ Partial Public Class 顧客_DM文面編集
                 MSG1 = MSG1 & "既存の [ " & ファイル名 & " ] は 書換えられます" & vbCr & vbCr
                 MSG1 = MSG1 & "書換えよろしいですか"
 
-                応答 = MsgBox(MSG1, MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question)
+                応答 = MsgBox(MSG1, MsgBoxStyle.YesNo + MsgBoxStyle.Question)
                 If 応答 = vbNo Then
                     RTN = 1
                 End If

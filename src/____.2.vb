@@ -230,7 +230,7 @@ Partial Public Class 顧客_封筒宛名位置編集
             msg = "[ " & FNAME & " ] の 封筒宛名用データ を" & vbCr & vbCr
             msg = msg & "[ " & SAKI_ZUG & " ]フォルダーに 保存します。"
 
-            ANS = MsgBox(msg, MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
+            ANS = MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
             If ANS = vbNo Then Exit Sub
 
             用紙向き = Combo用紙向き.Text
@@ -280,7 +280,7 @@ Partial Public Class 顧客_封筒宛名位置編集
         BEEP警告音()
         msg = "[ " & FNAME & " ] の 封筒宛名用データ を" & vbCr & vbCr
         msg = msg & "[ " & SAKI_ZUG & " ]フォルダーから 読み出します。"
-        ANS = MsgBox(msg, MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
+        ANS = MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
         If ANS = vbNo Then Exit Sub
 
         ReDim 封筒配列(23)

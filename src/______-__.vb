@@ -555,7 +555,7 @@ LOOP5:
             確認 = "印刷を 開始します" & vbCr & vbCr
             確認 += "用紙向きは " & MODIRE & "置き です"
 
-            YN = MsgBox(確認, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical)
+            YN = MsgBox(確認, MsgBoxStyle.Question + MsgBoxStyle.YesNo)
             If YN = vbNo Then Exit Sub
         End If
 

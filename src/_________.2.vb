@@ -244,7 +244,7 @@ Public Class 帳簿_消費税額集計
         End If
         MSTR = "一覧表データを Excel へ エクスポートします。" & vbCr & vbCr
         MSTR &= "保存先フォルダー [  " & NEW_FOLDER & "  ]"
-        ANS = MsgBox(MSTR, MsgBoxStyle.Question + MsgBoxStyle.Critical + MsgBoxStyle.YesNo)
+        ANS = MsgBox(MSTR, MsgBoxStyle.Question + MsgBoxStyle.YesNo)
         If ANS = vbNo Then
             Exit Sub
         End If
@@ -679,7 +679,7 @@ Public Class 帳簿_消費税額集計
             Else
                 MEM &= "頁数は  縦 [ " & 縦頁MAX & " ]　×　横 [ " & 横頁MAX & " ]  =  合計 [ " & 横頁MAX * 縦頁MAX & " ] 頁になります"
             End If
-            ANS = MsgBox(MEM, MsgBoxStyle.Question + MsgBoxStyle.Critical + MsgBoxStyle.YesNo)
+            ANS = MsgBox(MEM, MsgBoxStyle.Question + MsgBoxStyle.YesNo)
             If ANS = vbNo Then Exit Sub
         End If
         印刷頁MODE = "全頁"
