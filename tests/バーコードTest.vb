@@ -244,6 +244,37 @@ Public Class バーコードTest
     End Sub
 
     <Fact>
+    Public Sub 売価と税込売価は端数処理の設定で丸める()
+        新しいデータで起動()
+        Dim F As バーコードラベル作成_印刷 = 開く()
+        Dim 押す = Sub(名前 As String) F.GetType().GetMethod(名前, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, New Object() {Nothing, New KeyPressEventArgs(Chr(13))})
+        各種設定値.各種設定値_書き替え("消費税端数処理", "四捨五入")
+        F.TXT売単価.Text = "125"
+        押す("Txt売単価_KeyPress")
+        Assert.Equal("138", F.Txt税込売価.Text)
+        各種設定値.各種設定値_書き替え("消費税端数処理", "切上げ")
+        F.Txt税率.Text = "8"
+        For Each 例 As String() In {New String() {"14", "12"}, New String() {"135", "125"}}
+            F.Txt税込売価.Text = 例(0)
+            押す("Txt税込売価_KeyPress")
+            Assert.Equal(例(1), F.TXT売単価.Text)
+        Next
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 千枚を超える表でも見本のラベルを選べる()
+        新しいデータで起動()
+        For I As Integer = 1 To 1001
+            実行("INSERT INTO バーコードラベル編集用TBL (商品コード, 型式, 容量, 摘要1, 摘要2, 摘要3, バーコード, 仕入単価, 売単価, 税込単価, 管理) VALUES (' ', '品', ' ', ' ', ' ', ' ', ?, 0, 100, 110, 0)", "2" & Format(I, "000000000000"))
+        Next
+        Dim F As バーコードラベル作成_印刷 = 開く()
+        ラベルを押す(F, 0, 0, MouseButtons.Left)
+        Assert.Equal("2000000000001", F.Lblバーコード.Text)
+        F.Close()
+    End Sub
+
+    <Fact>
     Public Sub JANのチェックデジットと描くバーの本数()
         Assert.Equal("4", バーコード作成.FUNチェックデジット("490123456789"))
         Assert.Equal("5", バーコード作成.FUNチェックデジット("200000000001"))

@@ -101,4 +101,24 @@ Public Class 予定Test
         Assert.Equal(40, Text.RegularExpressions.Regex.Matches(文字, "本日の用件").Count)
     End Sub
 
+    <Fact>
+    Public Sub 毎月の予定が頁を跨いでも本日の予定を飛ばさない()
+        新しいデータで起動()
+        For I As Integer = 1 To 35
+            実行("INSERT INTO 予定_毎月 (日, 開始時刻, 担当者, 用件内訳, 予定ID) VALUES (?, '09:00', '0', ?, ?)", Format(Today.Day, "00"), "毎月の用件" & I, Format(I, "00000000"))
+        Next
+        For I As Integer = 1 To 3
+            予定を入れる(Format(I, "00000000"), Today, "本日の用件" & I)
+        Next
+        Dim 前 As String() = 印刷済みPDF()
+        モーダル操作(Sub(F)
+                       マウス押す(CType(F, 予定お知らせ).Com印刷, MouseButtons.Left)
+                       F.Close()
+                   End Sub, 答える(DialogResult.Yes))
+        MyProject.Forms.予定お知らせ.予定確認("強制")
+        Dim 文字 As String = 印刷を待つ(前, 0)
+        Assert.Equal(35, Text.RegularExpressions.Regex.Matches(文字, "毎月の用件").Count)
+        Assert.Equal(3, Text.RegularExpressions.Regex.Matches(文字, "本日の用件").Count)
+    End Sub
+
 End Class
