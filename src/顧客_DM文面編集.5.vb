@@ -44,14 +44,14 @@ Partial Public Class 顧客_DM文面編集
 	End Sub
 
 	Private Sub Picture画像_MouseMove(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-		Dim 倍幅 As Single
+		Dim 左位置 As Single
 		
 		Dim Shift  As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
 		Dim X As Single = e.X
 		Dim Y As Single = e.Y
 		
 		Dim i As Short = Array.IndexOf(Picture画像, eventSender)
-		Dim 高三 As Single
+		Dim 上位置 As Single
 		If Shift = 1 Then
 			Exit Sub
 		End If
@@ -62,11 +62,11 @@ Partial Public Class 顧客_DM文面編集
 			Picture画像(i).Left = Picture画像(i).Left + X - XPOS
 			Picture画像(i).Top = Picture画像(i).Top + Y - YPOS
 			
-			高三 = Picture画像(i).Top / 縮小率
-			倍幅 = Picture画像(i).Left / 縮小率
+			上位置 = Picture画像(i).Top / 縮小率
+			左位置 = Picture画像(i).Left / 縮小率
 			
-			Txtロゴ_Y(i).Text = String.Format("{0:#,#0.0}", 高三)
-			Txtロゴ_X(i).Text = String.Format("{0:#,#0.0}", 倍幅)
+			Txtロゴ_Y(i).Text = String.Format("{0:#,#0.0}", 上位置)
+			Txtロゴ_X(i).Text = String.Format("{0:#,#0.0}", 左位置)
 			
 		End If
 		
@@ -74,20 +74,20 @@ Partial Public Class 顧客_DM文面編集
 	
 	Private Sub Picture画像_MouseUp(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 		Dim i As Short
-		Dim スタッフ As String
+		Dim 点検結果 As String
 		Dim Y_POS As Single
 		Dim X_POS As Single
 		
 		i = Array.IndexOf(Picture画像, eventSender)
 		
-		スタッフ = FUN水平位置範囲内_点検(X_POS, Picture画像(i).Left, Picture画像(i).Width, Picture内側.Width)
-		If スタッフ = "範囲外" Then
+		点検結果 = FUN水平位置範囲内_点検(X_POS, Picture画像(i).Left, Picture画像(i).Width, Picture内側.Width)
+		If 点検結果 = "範囲外" Then
 			Txtロゴ_X(i).Text = String.Format("{0:#,#0.0}", X_POS / 縮小率)
 			Picture画像(i).Left = X_POS
 		End If
 		
-		スタッフ = FUN垂直位置範囲内_点検(Y_POS, Picture画像(i).Top, Picture画像(i).Height, Picture内側.Height)
-		If スタッフ = "範囲外" Then
+		点検結果 = FUN垂直位置範囲内_点検(Y_POS, Picture画像(i).Top, Picture画像(i).Height, Picture内側.Height)
+		If 点検結果 = "範囲外" Then
 			Txtロゴ_Y(i).Text = String.Format("{0:#,#0.0}", Y_POS / 縮小率)
 			Picture画像(i).Top = Y_POS
 		End If
@@ -96,20 +96,20 @@ Partial Public Class 顧客_DM文面編集
 	End Sub
 	Private Sub COM画像削除_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles COM画像削除.Click
 		
-		Dim スタッフ As String
+		Dim 文言 As String
 		
-		スタッフ = System.IO.Path.GetFileName(Lbl取得先フォルダ(画像_POS).Text)
-		If スタッフ = "" Then
-			スタッフ = "画像( " & 画像_POS + 1 & " )に 画像は 有りません"
-			MsgBox(スタッフ, MsgBoxStyle.Exclamation)
+		文言 = System.IO.Path.GetFileName(Lbl取得先フォルダ(画像_POS).Text)
+		If 文言 = "" Then
+			文言 = "画像( " & 画像_POS + 1 & " )に 画像は 有りません"
+			MsgBox(文言, MsgBoxStyle.Exclamation)
 			Exit Sub
 		End If
 		
-		Dim キー As Short
-		スタッフ = "画像( " & 画像_POS + 1 & " ) " & "[ " & スタッフ & " ]の 画像を 削除します"
-		キー = MsgBox(スタッフ, MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation)
+		Dim 応答 As Short
+		文言 = "画像( " & 画像_POS + 1 & " ) " & "[ " & 文言 & " ]の 画像を 削除します"
+		応答 = MsgBox(文言, MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation)
 		' Clearing the label is what marks this slot as empty for the next delete.
-		If キー = MsgBoxResult.Yes Then
+		If 応答 = MsgBoxResult.Yes Then
 			Lbl取得先フォルダ(画像_POS).Text = ""
 			Picture画像(画像_POS).Image = Nothing
 			Picture_SMN(画像_POS).Image = Nothing
@@ -121,7 +121,7 @@ Partial Public Class 顧客_DM文面編集
 		
 		Dim bmp As Bitmap
 		Dim gpx As Graphics
-		Dim スタッフ As String
+		Dim 取込みファイル As String
 		Dim 旧画像 As Image = Nothing
 		
 		' The old path is kept so a failed load can put the label back.
@@ -133,15 +133,15 @@ Partial Public Class 顧客_DM文面編集
 			
 		End If
 		
-		スタッフ = OpenFileDialog1.FileName
+		取込みファイル = OpenFileDialog1.FileName
 		
-		Lbl取得先フォルダ(画像_POS).Text = スタッフ
+		Lbl取得先フォルダ(画像_POS).Text = 取込みファイル
 		
 		Try
 			
 			' Image.FromFile keeps the file open for as long as the image lives.
 			旧画像 = PICImage(画像_POS)
-			PICImage(画像_POS) = Image.FromFile(スタッフ)
+			PICImage(画像_POS) = Image.FromFile(取込みファイル)
 			
 		Catch ex As Exception
 			MsgBox("利用できないデータです", MsgBoxStyle.Exclamation)
@@ -325,8 +325,8 @@ Partial Public Class 顧客_DM文面編集
 	End Sub
 	Private Sub Txtロゴ_X_Leave(ByVal eventSender As System.Object, ByVal E As System.EventArgs)
 		Dim i As Short
-		Dim スタッフ As String
-		Dim ZZZ座標 As Single
+		Dim 点検結果 As String
+		Dim 画面座標 As Single
 		Dim X_POS As Single
 		
 		i = Array.IndexOf(Txtロゴ_X, eventSender)
@@ -337,14 +337,14 @@ Partial Public Class 顧客_DM文面編集
 		
 		' Letter units are turned into screen pixels for the range check and back again for
 		' display.
-		ZZZ座標 = Val(Txtロゴ_X(i).Text) * 縮小率
+		画面座標 = Val(Txtロゴ_X(i).Text) * 縮小率
 		
-		スタッフ = FUN水平位置範囲内_点検(X_POS, ZZZ座標, Picture画像(i).Width, Picture内側.Width)
-		If スタッフ = "範囲外" Then
-			ZZZ座標 = X_POS
+		点検結果 = FUN水平位置範囲内_点検(X_POS, 画面座標, Picture画像(i).Width, Picture内側.Width)
+		If 点検結果 = "範囲外" Then
+			画面座標 = X_POS
 		End If
 		
-		Txtロゴ_X(i).Text = String.Format("{0:#,#0.0}", ZZZ座標 / 縮小率)
+		Txtロゴ_X(i).Text = String.Format("{0:#,#0.0}", 画面座標 / 縮小率)
 		
 		モニター表示()
 	End Sub
@@ -359,8 +359,8 @@ Partial Public Class 顧客_DM文面編集
 	End Sub
 	Private Sub Txtロゴ_Y_Leave(ByVal eventSender As System.Object, ByVal E As System.EventArgs)
 		Dim i As Short
-		Dim ZZZ座標 As Single
-		Dim スタッフ As String
+		Dim 画面座標 As Single
+		Dim 点検結果 As String
 		Dim Y_POS As Single
 		
 		i = Array.IndexOf(Txtロゴ_Y, eventSender)
@@ -368,13 +368,13 @@ Partial Public Class 顧客_DM文面編集
 			Txtロゴ_Y(i).Text = "0"
 		End If
 		
-		ZZZ座標 = Val(Txtロゴ_Y(i).Text) * 縮小率
+		画面座標 = Val(Txtロゴ_Y(i).Text) * 縮小率
 		
-		スタッフ = FUN垂直位置範囲内_点検(Y_POS, ZZZ座標, Picture画像(i).Height, Picture内側.Height)
-		If スタッフ = "範囲外" Then
-			ZZZ座標 = Y_POS
+		点検結果 = FUN垂直位置範囲内_点検(Y_POS, 画面座標, Picture画像(i).Height, Picture内側.Height)
+		If 点検結果 = "範囲外" Then
+			画面座標 = Y_POS
 		End If
-		Txtロゴ_Y(i).Text = String.Format("{0:#,#0.0}", ZZZ座標 / 縮小率)
+		Txtロゴ_Y(i).Text = String.Format("{0:#,#0.0}", 画面座標 / 縮小率)
 		モニター表示()
 	End Sub
 	Private Sub Slider横幅_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -549,28 +549,28 @@ Partial Public Class 顧客_DM文面編集
 			Picture挨拶文(i).Left = Picture挨拶文(i).Left + X - XPOS
 			Picture挨拶文(i).Top = Picture挨拶文(i).Top + Y - YPOS
 			
-			Dim 倍幅 As Single = Picture挨拶文(i).Left / 縮小率
-			Dim 高三 As Single = Picture挨拶文(i).Top / 縮小率
-			Txt挨拶_X(i).Text = String.Format("{0:#,#0.0}", 倍幅)
-			Txt挨拶_Y(i).Text = String.Format("{0:#,#0.0}", 高三)
+			Dim 左位置 As Single = Picture挨拶文(i).Left / 縮小率
+			Dim 上位置 As Single = Picture挨拶文(i).Top / 縮小率
+			Txt挨拶_X(i).Text = String.Format("{0:#,#0.0}", 左位置)
+			Txt挨拶_Y(i).Text = String.Format("{0:#,#0.0}", 上位置)
 		End If
 	End Sub
 	Private Sub Picture挨拶文_MouseUp(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 		Dim i As Short
-		Dim スタッフ As String
+		Dim 点検結果 As String
 		Dim X_POS As Single
 		Dim Y_POS As Single
 		
 		i = Array.IndexOf(Picture挨拶文, eventSender)
 		
-		スタッフ = FUN水平位置範囲内_点検(X_POS, Picture挨拶文(i).Left, Picture挨拶文(i).Width, Picture内側.Width)
-		If スタッフ = "範囲外" Then
+		点検結果 = FUN水平位置範囲内_点検(X_POS, Picture挨拶文(i).Left, Picture挨拶文(i).Width, Picture内側.Width)
+		If 点検結果 = "範囲外" Then
 			Txt挨拶_X(i).Text = String.Format("{0:#,#0.0}", X_POS / 縮小率)
 			Picture挨拶文(i).Left = X_POS
 		End If
 		
-		スタッフ = FUN垂直位置範囲内_点検(Y_POS, Picture挨拶文(i).Top, Picture挨拶文(i).Height, Picture内側.Height)
-		If スタッフ = "範囲外" Then
+		点検結果 = FUN垂直位置範囲内_点検(Y_POS, Picture挨拶文(i).Top, Picture挨拶文(i).Height, Picture内側.Height)
+		If 点検結果 = "範囲外" Then
 			Txt挨拶_Y(i).Text = String.Format("{0:#,#0.0}", Y_POS / 縮小率)
 			Picture挨拶文(i).Top = Y_POS
 		End If
