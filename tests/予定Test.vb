@@ -6,6 +6,17 @@ Public Class 予定Test
         実行("INSERT INTO 予定_日常 (予定ID, 年月日, 開始時刻, 担当者, 用件内訳) VALUES (?, ?, '10:00', ?, ?)", ID, 日, 担当者, 用件)
     End Sub
 
+    ''' <summary>予定の確認画面の印刷釦を左で押し、刷られた PDF の文字を返す。</summary>
+    Private Shared Function 本日の予定一覧を印刷する(ByRef 頁数 As Integer) As String
+        Dim 前 As String() = 印刷済みPDF()
+        モーダル操作(Sub(F)
+                       マウス押す(CType(F, 予定お知らせ).Com印刷, MouseButtons.Left)
+                       F.Close()
+                   End Sub, 答える(DialogResult.Yes))
+        MyProject.Forms.予定お知らせ.予定確認("強制")
+        Return 印刷を待つ(前, 頁数)
+    End Function
+
     <Fact>
     Public Sub 起動時の予定確認は今日と三日先と未完了の予定を並べる()
         新しいデータで起動()
@@ -87,14 +98,8 @@ Public Class 予定Test
             予定を入れる(Format(I, "00000000"), Today, "本日の用件" & I)
         Next
         予定を入れる("00000041", Today.AddDays(1), "明日の用件")
-        Dim 前 As String() = 印刷済みPDF()
-        モーダル操作(Sub(F)
-                       マウス押す(CType(F, 予定お知らせ).Com印刷, MouseButtons.Left)
-                       F.Close()
-                   End Sub, 答える(DialogResult.Yes))
-        MyProject.Forms.予定お知らせ.予定確認("強制")
         Dim 頁数 As Integer
-        Dim 文字 As String = 印刷を待つ(前, 頁数)
+        Dim 文字 As String = 本日の予定一覧を印刷する(頁数)
         Assert.Equal(2, 頁数)
         Assert.Contains("本日の予定一覧", 文字)
         Assert.Contains("明日の用件", 文字)
@@ -110,13 +115,7 @@ Public Class 予定Test
         For I As Integer = 1 To 3
             予定を入れる(Format(I, "00000000"), Today, "本日の用件" & I)
         Next
-        Dim 前 As String() = 印刷済みPDF()
-        モーダル操作(Sub(F)
-                       マウス押す(CType(F, 予定お知らせ).Com印刷, MouseButtons.Left)
-                       F.Close()
-                   End Sub, 答える(DialogResult.Yes))
-        MyProject.Forms.予定お知らせ.予定確認("強制")
-        Dim 文字 As String = 印刷を待つ(前, 0)
+        Dim 文字 As String = 本日の予定一覧を印刷する(0)
         Assert.Equal(35, Text.RegularExpressions.Regex.Matches(文字, "毎月の用件").Count)
         Assert.Equal(3, Text.RegularExpressions.Regex.Matches(文字, "本日の用件").Count)
     End Sub
