@@ -690,8 +690,8 @@ Partial Public Class 顧客_封筒宛名位置編集
 
 
 
-        WK_STRING1 = CSng(IIf(Not IsNumeric(Txtロゴ_X(Index).Text), 0, Txtロゴ_X(Index).Text))
-        WK_STRING2 = CSng(IIf(Not IsNumeric(Txtロゴ_Y(Index).Text), 0, Txtロゴ_Y(Index).Text))
+        WK_STRING1 = CSng(Funコンマ抜き金額(Txtロゴ_X(Index).Text))
+        WK_STRING2 = CSng(Funコンマ抜き金額(Txtロゴ_Y(Index).Text))
 
 
         Select Case KEYCODE

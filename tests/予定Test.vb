@@ -109,8 +109,10 @@ Public Class 予定Test
     <Fact>
     Public Sub 毎月の予定が頁を跨いでも本日の予定を飛ばさない()
         新しいデータで起動()
+        ' 月末の日は 31 日の分を見る (予定お知らせ.通常予定印刷 と同じ)。
+        Dim 日 As String = If(Today.AddDays(1).Day = 1, "31", Format(Today.Day, "00"))
         For I As Integer = 1 To 35
-            実行("INSERT INTO 予定_毎月 (日, 開始時刻, 担当者, 用件内訳, 予定ID) VALUES (?, '09:00', '0', ?, ?)", Format(Today.Day, "00"), "毎月の用件" & I, Format(I, "00000000"))
+            実行("INSERT INTO 予定_毎月 (日, 開始時刻, 担当者, 用件内訳, 予定ID) VALUES (?, '09:00', '0', ?, ?)", 日, "毎月の用件" & I, Format(I, "00000000"))
         Next
         For I As Integer = 1 To 3
             予定を入れる(Format(I, "00000000"), Today, "本日の用件" & I)
