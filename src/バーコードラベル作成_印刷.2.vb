@@ -103,7 +103,7 @@ Partial Friend Class バーコードラベル作成_印刷
             縮小率 = FUN頁幅基準()
         ElseIf Combo縮小率.Text = "全体表示" Then
             縮小率 = FUN全体表示()
-        Else
+        ElseIf IsNumeric(Combo縮小率.Text) Then
             縮小率 = CDbl(Combo縮小率.Text / 100)
         End If
 
@@ -434,8 +434,8 @@ Partial Friend Class バーコードラベル作成_印刷
                 .Add("商品コード", System.Data.OleDb.OleDbType.VarWChar).Value = DataSetIB.Rows(i)("商品コード")
                 .Add("型式", System.Data.OleDb.OleDbType.VarWChar).Value = DataSetIB.Rows(i)("型式")
                 .Add("仕入単価", System.Data.OleDb.OleDbType.Integer).Value = DataSetIB.Rows(i)("仕入単価")
-                .Add("売単価", System.Data.OleDb.OleDbType.Double).Value = IIf(IsDBNull(DataSetIB.Rows(i)("売単価")), " ", DataSetIB.Rows(i)("売単価"))
-                .Add("税込単価", System.Data.OleDb.OleDbType.Double).Value = IIf(IsDBNull(DataSetIB.Rows(i)("税込単価")), " ", DataSetIB.Rows(i)("税込単価"))
+                .Add("売単価", System.Data.OleDb.OleDbType.Double).Value = IIf(IsDBNull(DataSetIB.Rows(i)("売単価")), DBNull.Value, DataSetIB.Rows(i)("売単価"))
+                .Add("税込単価", System.Data.OleDb.OleDbType.Double).Value = IIf(IsDBNull(DataSetIB.Rows(i)("税込単価")), DBNull.Value, DataSetIB.Rows(i)("税込単価"))
                 .Add("容量", System.Data.OleDb.OleDbType.VarWChar).Value = IIf(IsDBNull(DataSetIB.Rows(i)("容量")), " ", DataSetIB.Rows(i)("容量"))
                 .Add("摘要1", System.Data.OleDb.OleDbType.VarWChar).Value = IIf(IsDBNull(DataSetIB.Rows(i)("摘要1")), " ", DataSetIB.Rows(i)("摘要1"))
                 .Add("摘要2", System.Data.OleDb.OleDbType.VarWChar).Value = IIf(IsDBNull(DataSetIB.Rows(i)("摘要2")), " ", DataSetIB.Rows(i)("摘要2"))

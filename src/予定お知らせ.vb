@@ -149,10 +149,13 @@ Partial Friend Class 予定お知らせ
 		Else
 			対象ー月 = Strings.Right(CStr(Today), 2)
 		End If
-		' On the last day of any month the key is '31', so day-31 entries also appear on the 30th
-		' or 28th. Both keys rely on CStr(Today) ending in a zero-padded two-digit day.
-		SQL分 = "SELECT * FROM 予定_毎月 WHERE 日 ='" & 対象ー月 & "' "
+		' On the last day of any month the key '31' is asked for beside the day itself, so day-31
+		' entries also appear on the 30th or 28th. Both keys rely on CStr(Today) ending in a
+		' zero-padded two-digit day.
+		SQL分 = "SELECT * FROM 予定_毎月 WHERE 日 = ? OR 日 = ?"
 		DB_アダプタ = New System.Data.OleDb.OleDbDataAdapter(SQL分, GLV.CONS)
+		DB_アダプタ.SelectCommand.Parameters.AddWithValue("日", 対象ー月)
+		DB_アダプタ.SelectCommand.Parameters.AddWithValue("当日", Strings.Right(CStr(Today), 2))
 		DB_テーブル = New System.Data.DataTable
 		DB_テーブル.Clear()
 		
@@ -352,8 +355,10 @@ Partial Friend Class 予定お知らせ
 			対象ー月 = Strings.Right(CStr(Today), 2)
 		End If
 		
-		SQL分 = "SELECT * FROM 予定_毎月 WHERE 日 ='" & 対象ー月 & "' "
+		SQL分 = "SELECT * FROM 予定_毎月 WHERE 日 = ? OR 日 = ?"
 		DB_アダプタ = New System.Data.OleDb.OleDbDataAdapter(SQL分, GLV.CONS)
+		DB_アダプタ.SelectCommand.Parameters.AddWithValue("日", 対象ー月)
+		DB_アダプタ.SelectCommand.Parameters.AddWithValue("当日", Strings.Right(CStr(Today), 2))
 		DB_テーブル = New System.Data.DataTable
 		DB_テーブル.Clear()
 		

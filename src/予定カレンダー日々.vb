@@ -215,6 +215,13 @@ Friend Class 予定カレンダー日々
 
                 予定ID(CU1) = "00000000"
 
+                Txt担当者(CU1).Enabled = True
+                Txt用件(CU1).ReadOnly = False
+                Txt用件(CU1).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000008)
+                Txt相手場所(CU1).ReadOnly = False
+                Txt相手場所(CU1).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000008)
+                Txt開始時刻(CU1).Enabled = True
+
                 Txt用件(CU1).BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
                 Txt相手場所(CU1).BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
 
@@ -257,8 +264,8 @@ Friend Class 予定カレンダー日々
 
         WK日 = Date.FromOADate(HH.ToOADate + 1)
 
-        ' On the last day of a month the query asks for day "31", so entries filed under 31 show
-        ' on that day in every month. This relies on the date converting to a yyyy/MM/dd string.
+        ' On the last day of a month the query also asks for day "31", so entries filed under 31
+        ' show on that day in every month. This relies on the date converting to a yyyy/MM/dd string.
         If Mid(WK日, 6, 2) <> Mid(HH, 6, 2) Then
             DD = "31"
         Else
@@ -267,10 +274,11 @@ Friend Class 予定カレンダー日々
             DD = Microsoft.VisualBasic.Right(HH, 2)
         End If
 
-        SQL = "SELECT * FROM 予定_毎月 WHERE 日=? ORDER BY 開始時刻;"
+        SQL = "SELECT * FROM 予定_毎月 WHERE 日=? OR 日=? ORDER BY 開始時刻;"
 
         DA = New System.Data.OleDb.OleDbDataAdapter(SQL, CONS)
         DA.SelectCommand.Parameters.Add("日", System.Data.OleDb.OleDbType.VarWChar).Value = DD
+        DA.SelectCommand.Parameters.Add("当日", System.Data.OleDb.OleDbType.VarWChar).Value = Microsoft.VisualBasic.Right(HH, 2)
         DT = New System.Data.DataTable
         DT.Clear()
         DA.Fill(DT)

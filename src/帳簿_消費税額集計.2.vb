@@ -211,6 +211,7 @@ Public Class 帳簿_消費税額集計
     End Sub
 
     Sub 並べ替え(ByVal 対象列 As Integer)
+        If 対象列 >= DataGridView1.Columns.Count Then 対象列 = 0 '相手先別で選んだ列が商品別に無い時
         If DataGridView1.Columns(対象列).HeaderText = "和暦" Then
             対象列 = DataGridView1.Columns("日付").Index
         End If
@@ -375,7 +376,7 @@ Public Class 帳簿_消費税額集計
             Exit Sub
         End If
         If IsDBNull(DataGridView1.Rows(行).Cells(0).Value) Then Exit Sub
-        If DataGridView1.Rows(行).Cells(0).Value = 0 Then Exit Sub
+        If Val(DataGridView1.Rows(行).Cells(0).Value) = 0 Then Exit Sub
         If Optionその他分.Checked = True Then
             MEM = DataGridView1.Rows(行).Cells(0).Value
             If Trim(MEM) = "" Then

@@ -152,7 +152,7 @@ Partial Public Class 顧客_DM印刷
         ElseIf 各種設定値.Fun各種設定値読込み("顧客家族欄利用") = 1 Then
             Y = 568 + (保有商品数 - 20) * YTM
         Else
-            Y = 568 + (保有商品数 - 33) * YTM
+            Y = 568 + Math.Max(保有商品数 - 33, 0) * YTM
         End If
         FUN_Picture1の高さ設定 = Y
     End Function

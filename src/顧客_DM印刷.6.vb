@@ -178,14 +178,14 @@ Partial Public Class 顧客_DM印刷
         データセット.Clear()
         ADPTA.Fill(データセット)
 
-        ZIPCD = データセット.Rows(0).Item("郵便番号")
+        ZIPCD = IIf(IsDBNull(データセット.Rows(0).Item("郵便番号")), "", データセット.Rows(0).Item("郵便番号"))
         ZIPCD = VB.Left(ZIPCD, 3) & "-" & VB.Right(ZIPCD, 4)
 
         FUN郵便番号 = ZIPCD
     End Function
 
     Function FUN名前の変換(ByRef 氏名 As String, ByRef 名前 As String) As String
-        Dim TMP氏名 As String = ""
+        Dim TMP氏名 As String = 氏名
 
         FUN名前の変換 = 氏名
         If InStr(氏名, " ") > 0 Then

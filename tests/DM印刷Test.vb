@@ -198,8 +198,13 @@ Public Class DM印刷Test
         Assert.Contains("顧客２ 太郎", 文字)
         Assert.Contains("顧客４５ 太郎", 文字)
         F.Picture1.Image = Nothing
+        各種設定値.各種設定値_書き替え("顧客保有商品欄利用", "1")
+        For I As Integer = 1 To 25
+            実行("INSERT INTO 保有商品 (顧客ID, 商品ID, 品名) VALUES (?, '000001', 'テレビ')", CStr(F.DataGridView1.Rows(0).Cells("顧客ID").Value))
+        Next
         マウス押す(F.Opt顧客台帳, MouseButtons.Left)
         Assert.NotNull(F.Picture1.Image)
+        Assert.Equal(568, F.Picture1.Height)
         前 = 印刷済みPDF()
         モーダル操作(答える(DialogResult.Yes))
         マウス押す(F.Com表示頁印刷, MouseButtons.Left)

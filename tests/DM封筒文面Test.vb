@@ -44,6 +44,7 @@ Public Class DM封筒文面Test
         新しいデータで起動()
         文面を入れる("春の案内", "春の大売り出し", 20)
         Dim F As 顧客_DM印刷 = 開く()
+        実行("UPDATE MT_顧客台帳 SET 郵便番号 = NULL")
         マウス押す(F.Opt文面印刷, MouseButtons.Left)
         Assert.Equal("春の案内", F.TXT文面名.Text)
         Assert.NotNull(F.Picture文面内側.Image)

@@ -70,6 +70,23 @@ Public Class バーコードTest
     End Sub
 
     <Fact>
+    Public Sub 打った倍率で見本を描き数でない倍率は消して窓を変えても前の倍率で描く()
+        新しいデータで起動()
+        Dim F As バーコードラベル作成_印刷 = 開く()
+        Dim 打つ As Action(Of String) = Sub(文字)
+                                         F.Combo縮小率.Text = 文字
+                                         F.GetType().GetMethod("Combo縮小率_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, New Object() {Nothing, New KeyPressEventArgs(Chr(13))})
+                                     End Sub
+        打つ("50")
+        Assert.Equal(CInt(210 * 0.5 * 3.78), F.Picture1.Width)
+        打つ("五十")
+        Assert.Equal("", F.Combo縮小率.Text)
+        GetType(Form).GetMethod("OnResizeEnd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, New Object() {EventArgs.Empty})
+        Assert.Equal(CInt(210 * 0.5 * 3.78), F.Picture1.Width)
+        F.Close()
+    End Sub
+
+    <Fact>
     Public Sub 商品を選び税率と単位と摘要文を選んで足す()
         新しいデータで起動()
         顧客と商品を入れる()

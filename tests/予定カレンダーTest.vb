@@ -174,4 +174,39 @@ Public Class 予定カレンダーTest
         Assert.DoesNotContain(今日, Function(X) X.Contains("他人"))
     End Sub
 
+    <Fact>
+    Public Sub 毎月の予定は三十日の月の末日にもその日の分を出す()
+        新しいデータで起動()
+        実行("INSERT INTO 予定_毎月 (予定ID, 日, 開始時刻, 担当者, 用件内訳) VALUES ('00000001', '30', '10:00', '0', '三十日の締め')")
+        Dim 末日 As Date = Today
+        Do Until 末日.Day = 30 AndAlso 末日.AddDays(1).Day = 1
+            末日 = 末日.AddDays(1)
+        Loop
+        Dim F As 予定カレンダー日々 = 開く()
+        For I As Integer = 1 To (末日.Year - Today.Year) * 12 + 末日.Month - Today.Month
+            F.Com次月.PerformClick()
+        Next
+        Dim 行 As Integer = Array.FindIndex(CType(欄(F, "Txt日付"), TextBox()), Function(T) T.Text = 末日.ToString("yyyy/MM/dd"))
+        Assert.Equal("三十日の締め", CType(欄(F, "Txt用件"), TextBox())(行).Text)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub 営業マン用の予定表は他人の予定だけを灰色の読むだけにし月を送ると空きの行は書ける()
+        新しいデータで起動()
+        Environment.SetEnvironmentVariable("BRINOTOR_CLIENT", "営業マン用")
+        Environment.SetEnvironmentVariable("BRINOTOR_TANTO", "2")
+        スタート.起動準備()
+        実行("INSERT INTO 予定_日常 (予定ID, 年月日, 担当者, 用件内訳) VALUES ('00000001', ?, '5', '他人')", Today)
+        Dim F As 予定カレンダー日々 = 開く()
+        Dim 用件 As TextBox() = 欄(F, "Txt用件")
+        Dim 行 As Integer = Array.FindIndex(用件, Function(T) T.Text = "他人")
+        Assert.True(用件(行).ReadOnly)
+        F.Com次月.PerformClick()
+        Assert.Equal("", 用件(行).Text)
+        Assert.False(用件(行).ReadOnly)
+        Assert.True(CType(欄(F, "Txt開始時刻"), TextBox())(行).Enabled)
+        F.Close()
+    End Sub
+
 End Class

@@ -79,9 +79,11 @@ Public Class 消費税額集計Test
         新しいデータで起動()
         売上を入れる()
         Dim F As 帳簿_消費税額集計 = 開く()
+        見出しを押す(F.DataGridView1, F.DataGridView1.Columns.Count - 1)
         Dim 山田 As Integer = F.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells("ID").Value) = "000100").Index
         セルを押す(F.DataGridView1, 1, 山田)
         Assert.Equal("000100", F.Lbl相手ID.Text)
+        セルを押す(F.DataGridView1, 0, F.DataGridView1.Rows.Count - 1)
         Dim テレビ As Integer = F.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells("商品ID").Value) = "000001").Index
         セルを押す(F.DataGridView1, 0, テレビ)
         Dim 出納 As 商品出納帳 = MyProject.Forms.商品出納帳
